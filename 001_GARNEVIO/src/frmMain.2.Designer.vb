@@ -1,0 +1,55 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents File As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents View As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomInToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomOutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PanToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomToAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Tools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddMap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddShapeFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddAirPhotoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MapOut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GPS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Help As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents mapMain As AxMapWinGIS.AxMap
+    Friend WithEvents MenuCreateNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuOpenOld As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BackZoomToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ContextMenu1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents GroupsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuAddGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuRemoveGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuRenameGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuExpandGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuCollapseGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuExpandAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuCollapseAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MoveGroupUp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MoveGroupDown As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LayersToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents removeLayer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents clearAllLayers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menuRenameLayer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MeasureTools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ZoomToLayerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents sbXToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents sbYToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents DistToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents LengthMeasure As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AreaMeasure As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportToBitMap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutUs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GPSCOMSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Identify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LandMapIdentify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AttributeSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveProject As System.Windows.Forms.ToolStripMenuItem
+End Class
