@@ -9,7 +9,22 @@ Partial Public Class frmMain
     Friend WithEvents ForestryRemoveField As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents FroestryRenameField As System.Windows.Forms.ToolStripMenuItem
 
-    Public DataDir As String
+    Public DataDir As String = "RenvaRia"
+    Public chkGPSopen As Boolean
+    Public chkOnLineMap As Boolean
+    Public sysType As String = ""
+    Public FontSize As Integer = 12
+    Friend WithEvents mnSetToFoundPoint As New System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnDeleteFoundPoint As New System.Windows.Forms.ToolStripMenuItem
+
+    ''' <summary>
+    ''' Takes the online map off before a shapefile is added over it. No online map is loaded by
+    ''' this program, so there are no tiles to take down; the flag is cleared.
+    ''' </summary>
+    Public Sub reMoveTiles()
+        chkOnLineMap = False
+        mapMain.Redraw()
+    End Sub
     Private MACadd As String
     Private MoveShapeStart As MapWinGIS.Point
     Private Tarea As Double
@@ -18,7 +33,7 @@ Partial Public Class frmMain
     Private chkMoveShapes As Boolean
 
 #Region "程式開啟載入與關閉============================================================================"
-    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Legend1.Map = mapMain.GetOcx
         Legend1.Groups.Add("航照圖")
         Legend1.Groups.Add("其它參考地圖")

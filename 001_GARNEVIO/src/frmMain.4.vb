@@ -18,6 +18,8 @@ Partial Public Class frmMain
         ByVal nXSrc As Integer, _
         ByVal nYSrc As Integer, _
         ByVal dwRop As Integer) As Boolean
+    Private Declare Function GetWindowDC Lib "user32.dll" (ByVal hwnd As Integer) As Integer
+    Private Declare Function GetDeviceCaps Lib "gdi32.dll" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
 
     Private Sub mnuExportToBitMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExportToBitMap.Click
 
@@ -253,7 +255,7 @@ Partial Public Class frmMain
     ''' LV 1 shows the layer and 0 hides it. Any other value leaves the visibility set by
     ''' Layers.Add. A missing file adds nothing and shows a message.
     ''' </summary>
-    Private Sub AddShapeFile(ByVal filename As String, ByVal LV As Integer)
+    Friend Sub AddShapeFile(ByVal filename As String, ByVal LV As Integer)
         If System.IO.File.Exists(filename) Then
             Dim ILIndex, visible As Integer
             Dim shp As New MapWinGIS.Shapefile

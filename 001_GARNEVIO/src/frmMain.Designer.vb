@@ -1,5 +1,21 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmMain
     Inherits System.Windows.Forms.Form
+
+    'Form 覆寫 Dispose 以清除元件清單。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    '為 Windows Form 設計工具的必要項
+    Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -94,6 +110,8 @@ Partial Class frmMain
         Me.DGVidentifierInfo = New System.Windows.Forms.DataGridView
         Me.tbGPSInfo = New System.Windows.Forms.TabPage
         Me.elevation = New System.Windows.Forms.Label
+        Me.lbSPH = New System.Windows.Forms.Label
+        Me.lbNorth = New System.Windows.Forms.Label
         Me.Label12 = New System.Windows.Forms.Label
         Me.VDOP = New System.Windows.Forms.Label
         Me.HDOP = New System.Windows.Forms.Label
@@ -806,6 +824,8 @@ Partial Class frmMain
         'tbGPSInfo
         '
         Me.tbGPSInfo.Controls.Add(Me.elevation)
+        Me.tbGPSInfo.Controls.Add(Me.lbSPH)
+        Me.tbGPSInfo.Controls.Add(Me.lbNorth)
         Me.tbGPSInfo.Controls.Add(Me.Label12)
         Me.tbGPSInfo.Controls.Add(Me.VDOP)
         Me.tbGPSInfo.Controls.Add(Me.HDOP)
@@ -844,6 +864,20 @@ Partial Class frmMain
         Me.elevation.Name = "elevation"
         Me.elevation.Size = New System.Drawing.Size(0, 12)
         Me.elevation.TabIndex = 23
+        '
+        'lbSPH
+        '
+        Me.lbSPH.AutoSize = True
+        Me.lbSPH.Location = New System.Drawing.Point(4, 205)
+        Me.lbSPH.Name = "lbSPH"
+        Me.lbSPH.Size = New System.Drawing.Size(0, 12)
+        '
+        'lbNorth
+        '
+        Me.lbNorth.AutoSize = True
+        Me.lbNorth.Location = New System.Drawing.Point(4, 222)
+        Me.lbNorth.Name = "lbNorth"
+        Me.lbNorth.Size = New System.Drawing.Size(0, 12)
         '
         'Label12
         '
@@ -1550,5 +1584,64 @@ Partial Class frmMain
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents AddLandMap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GPSst As System.Windows.Forms.Label
+    Friend WithEvents HDOP As System.Windows.Forms.Label
+    Friend WithEvents IconSaveProj As System.Windows.Forms.ToolStripButton
+    Friend WithEvents IdentifierByField As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IdentifierByLandNum As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LBAttributeSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents LabelAttributeSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Lat As System.Windows.Forms.Label
+    Friend WithEvents MapZoomIn As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MapZoomOut As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MapZoomPreView As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MapZoomToAll As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MenuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuPrintPreview As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuSaveAs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenAttributeData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PDOP As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents PictureBox2 As System.Windows.Forms.PictureBox
+    Friend WithEvents PrintByScale As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintDialog As System.Windows.Forms.PrintDialog
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TWD67 As System.Windows.Forms.Label
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents UTCdate As System.Windows.Forms.Label
+    Friend WithEvents UTCtime As System.Windows.Forms.Label
+    Friend WithEvents VDOP As System.Windows.Forms.Label
+    Friend WithEvents dlgSaveAsProject As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents elevation As System.Windows.Forms.Label
+    Friend WithEvents fixedType As System.Windows.Forms.Label
+    Friend WithEvents lon As System.Windows.Forms.Label
+    Friend WithEvents mnuPageSet As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbGPSInfo As System.Windows.Forms.TabPage
+    Friend WithEvents lbSPH As System.Windows.Forms.Label
+    Friend WithEvents lbNorth As System.Windows.Forms.Label
 
 End Class

@@ -1,5 +1,5 @@
 Imports System.Net.NetworkInformation
-Imports DALROVELTools.DALROVELTools
+Imports YSTCTools.YSTCTools
 Imports System.IO
 
 Public Class frmProductLicenses

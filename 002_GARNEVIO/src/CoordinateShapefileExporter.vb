@@ -21,7 +21,7 @@ Module CoordinateShapefileExporter
 
             '2-add 將修改後的資料 加入地圖
             '載入 新生成的Shp
-            Call frmMain.AddShapeFile(TargetfileName, 1, True)
+            Call frmMain.AddShapeFile(TargetfileName, 1)
             ' AddShapeFile is relied on to leave the new copy as the selected layer, so every
             ' later edit goes to the copied files and not the original.
             modefy_sf = frmMain.mapMain.GetObject(frmMain.Legend1.SelectedLayer)

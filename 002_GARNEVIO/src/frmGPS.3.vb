@@ -508,7 +508,7 @@ Partial Public Class frmGPS
             frmMain.TWD97.Text = ""
             frmMain.TWD67.Text = ""
             frmMain.elevation.Text = ""
-            frmMain.Label15.Text = ""
+            frmMain.TextBox1.Text = ""
             frmMain.lbSPH.Text = ""
             frmMain.lbNorth.Text = ""
 

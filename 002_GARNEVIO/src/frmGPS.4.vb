@@ -123,7 +123,7 @@ Partial Public Class frmGPS
             frmMain.TWD97.Text = ""
             frmMain.TWD67.Text = ""
             frmMain.elevation.Text = ""
-            frmMain.Label15.Text = ""
+            frmMain.TextBox1.Text = ""
             frmMain.lbSPH.Text = ""
             frmMain.lbNorth.Text = ""
             frmMain.IconStartGPS.Checked = False
@@ -240,7 +240,7 @@ Partial Public Class frmGPS
         frmMain.PictureBox2.Refresh()
 
         gr2.DrawRectangle(pn, New Rectangle(0, 0, PicWid - 2, PicHei - 2))
-        gr2.DrawLine(pn, New Point(0, PicHei * snrScale), New Point(PicWid - 2, Int(PicHei * snrScale)))
+        gr2.DrawLine(pn, New Drawing.Point(0, PicHei * snrScale), New Drawing.Point(PicWid - 2, Int(PicHei * snrScale)))
         Dim i As Integer
         ' Reads 14 slots, so each _oldSats array needs at least 14 elements.
         For i = 0 To 13
@@ -263,17 +263,17 @@ Partial Public Class frmGPS
                 Dim py As Integer = Fix(centerY - rr * Cos(azimuth * PI / 180))
 
                 gr1.DrawEllipse(pn2, px, py, 4, 4)
-                gr1.DrawString(satid, Font_, New SolidBrush(Color.Red), New Point(px - 6, py + 6))
+                gr1.DrawString(satid, Font_, New SolidBrush(Color.Red), New Drawing.Point(px - 6, py + 6))
 
                 '畫信號強度
                 Dim bbX As Integer = Fix(bbWid * i) + 2
                 ' SNR is read as a percentage of the scale: SNR 45 in a 100-pixel-high box gives
                 ' snrHei 80 and a 36-pixel bar.
                 Dim bbHei As Integer = Fix(snrHei * (snr * 0.01))    '0.01=(1/100)
-                gr2.DrawString(satid, Font2_, Brushes.Black, New Point(bbX, snrHei + 2))
+                gr2.DrawString(satid, Font2_, Brushes.Black, New Drawing.Point(bbX, snrHei + 2))
                 gr2.FillRectangle(Brushes.Blue, New Rectangle(bbX, snrHei - bbHei, bbWid2, bbHei))
                 If bbHei <> 0 Then
-                    gr2.DrawString(snr, Font2_, Brushes.White, New Point(bbX - 1, snrHei - bbHei))
+                    gr2.DrawString(snr, Font2_, Brushes.White, New Drawing.Point(bbX - 1, snrHei - bbHei))
                 End If
 
             End If

@@ -274,7 +274,7 @@ Partial Public Class frmGPS
                 Next
             Else
                 ' The 勘察計畫 layer offers only its first field.
-                OtherShp = frmMain.mapMain.GetObject(LayerHandle("勘察計畫"))
+                OtherShp = frmMain.mapMain.GetObject(get_LayerHandle("勘察計畫"))
                 cbSelectField.Items.Add(OtherShp.Field(0).Name)
 
             End If
@@ -355,7 +355,7 @@ Partial Public Class frmGPS
             If searchresult0 = OtherShp.CellValue(mapfield, OtherMapshp) Then
                 sid = OtherMapshp
                 frmMain.mapMain.ZoomToShape(lid, OtherMapshp)
-                If [myClass] = "Point" Then
+                If get_myClass() = "Point" Then
                     ' A point has no extent, so the view is replaced by a fixed box around it
                     ' rather than zoomed out.
                     SetMapExtent(OtherShp.Shape(sid).Point(0).x, OtherShp.Shape(sid).Point(0).y)
@@ -383,21 +383,21 @@ Partial Public Class frmGPS
         Next OtherMapshp
         '------------------------等比例縮小至圖幅------------------------------------
 
-        If [myClass] = "Polygon" Then
+        If get_myClass() = "Polygon" Then
             LandPointX = OtherShp.Shape(sid).Centroid.x
             LandPointY = OtherShp.Shape(sid).Centroid.y
             'get polygon center X,Y
             Dim LandStr As String = OtherShp.CellValue(cbSelectField.SelectedIndex, sid)
             ' The text ends at the distance label; no distance value is added here.
             NavInfo = "    設定導航至   " & LandStr & " , " & "距離目標點 : "
-        ElseIf [myClass] = "Point" Then
+        ElseIf get_myClass() = "Point" Then
             LandPointX = OtherShp.Shape(sid).Point(0).x
             LandPointY = OtherShp.Shape(sid).Point(0).y
             'get Pointx,Pointy
             Dim landstr As String = OtherShp.CellValue(cbSelectField.SelectedIndex, sid)
             NavInfo = "    設定導航至   " & landstr & " , " & "距離目標點 : "
 
-        ElseIf [myClass] = "Line" Then
+        ElseIf get_myClass() = "Line" Then
             ' Picks the middle vertex, rounding down: 5 points gives index 2, and 4 points also
             ' gives index 2.
             Dim LinePointNum As Integer = CInt(Int(OtherShp.Shape(sid).numPoints / 2))
