@@ -101,6 +101,7 @@ Namespace AxMapWinGIS
         Public LabelsShadowColor As MapColor = RGB(255, 255, 255)
         ''' <summary>Each item paints itself through the map's coordinate conversion.</summary>
         Public ReadOnly Items As New List(Of Action(Of Graphics, Func(Of Double, Double, PointF), Double))
+        Public ReadOnly Labels As New List(Of MapLabel)
     End Class
 
     ''' <summary>
@@ -272,7 +273,7 @@ Namespace AxMapWinGIS
 
         Private Const ZoomPercent As Double = 0.3
         Private ReadOnly m_DrawOrder As New List(Of Integer)
-        Private ReadOnly m_Drawings As New Dictionary(Of Integer, DrawingList)
+        Friend ReadOnly m_Drawings As New Dictionary(Of Integer, DrawingList)
         Private m_CurrentDrawing As Integer = -1
         Private m_Extents As New MapWinGIS.Extents
         Private ReadOnly m_History As New Stack(Of MapWinGIS.Extents)
@@ -295,7 +296,8 @@ Namespace AxMapWinGIS
             m_Extents.SetBounds(0, 0, 0, 1, 1, 0)
         End Sub
 
-        Public Property SendMouseDown As Boolean
+        ''' <summary>On, as the form's saved control state has it: the program's map picks rely on it without turning it on.</summary>
+        Public Property SendMouseDown As Boolean = True
         Public Property SendMouseUp As Boolean
 
         Public Property OcxState As AxHost.State
@@ -539,7 +541,7 @@ Namespace AxMapWinGIS
                 m_History.Push(m_Extents)
                 m_Extents = Fitted(value)
                 Invalidate()
-                RaiseEvent ExtentsChanged(Me, EventArgs.Empty)
+                Fire(Sub() RaiseEvent ExtentsChanged(Me, EventArgs.Empty))
             End Set
         End Property
 
@@ -561,7 +563,7 @@ Namespace AxMapWinGIS
             MyBase.OnResize(e)
             m_Extents = Fitted(m_Extents)
             Invalidate()
-            If ClientSize.Width > 0 And ClientSize.Height > 0 Then RaiseEvent ExtentsChanged(Me, EventArgs.Empty)
+            If ClientSize.Width > 0 And ClientSize.Height > 0 Then Fire(Sub() RaiseEvent ExtentsChanged(Me, EventArgs.Empty))
         End Sub
 
         Private Function LayerExtents(ByVal LayerHandle As Integer) As MapWinGIS.Extents
@@ -600,7 +602,7 @@ Namespace AxMapWinGIS
             If m_History.Count = 0 Then Return
             m_Extents = Fitted(m_History.Pop())
             Invalidate()
-            RaiseEvent ExtentsChanged(Me, EventArgs.Empty)
+            Fire(Sub() RaiseEvent ExtentsChanged(Me, EventArgs.Empty))
         End Sub
 
         ''' <summary>Shows the given share less ground around the same centre: 0.3 leaves 70% of the width.</summary>
@@ -728,13 +730,8 @@ Namespace AxMapWinGIS
 
         Public Sub AddDrawingLabel(ByVal DrawHandle As Integer, ByVal Text As String, ByVal Color As MapColor, ByVal x As Double, ByVal y As Double, ByVal hJustification As tkHJustification)
             If Not m_Drawings.ContainsKey(DrawHandle) Then Return
-            Dim list As DrawingList = m_Drawings(DrawHandle)
-            Dim label As New MapLabel With {.Text = Text, .Color = Color, .X = x, .Y = y, .Justify = hJustification}
-            AddDrawingItem(DrawHandle, Sub(g, toPixel, unit)
-                                           Using font As New Font(list.FontName, list.FontSize)
-                                               PaintLabel(g, label, toPixel(x, y), font, list.LabelsShadow, list.LabelsShadowColor, Nothing)
-                                           End Using
-                                       End Sub)
+            m_Drawings(DrawHandle).Labels.Add(New MapLabel With {.Text = Text, .Color = Color, .X = x, .Y = y, .Justify = hJustification})
+            Invalidate()
         End Sub
 #End Region
 
@@ -793,6 +790,11 @@ Namespace AxMapWinGIS
                 For Each item In list.Items
                     item(g, listToPixel, If(list.Spatial, sx, 1))
                 Next
+                Using font As New Font(list.FontName, list.FontSize)
+                    For Each label As MapLabel In list.Labels
+                        PaintLabel(g, label, listToPixel(label.X, label.Y), font, list.LabelsShadow, list.LabelsShadowColor, Nothing)
+                    Next
+                End Using
             Next
         End Sub
 
@@ -872,6 +874,18 @@ Namespace AxMapWinGIS
 #End Region
 
 #Region "Mouse"
+        ''' <summary>
+        ''' The control's events reach their handlers through COM, which keeps an exception in a
+        ''' handler from the control; here it is kept the same way, and written to the trace.
+        ''' </summary>
+        Private Shared Sub Fire(ByVal raise As Action)
+            Try
+                raise()
+            Catch ex As Exception
+                Trace.WriteLine(ex)
+            End Try
+        End Sub
+
         Private Shared Function ButtonCode(ByVal button As MouseButtons) As Short
             Select Case button
                 Case MouseButtons.Left
@@ -890,7 +904,7 @@ Namespace AxMapWinGIS
 
         Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
             MyBase.OnMouseDown(e)
-            If SendMouseDown Then RaiseEvent MouseDownEvent(Me, New _DMapEvents_MouseDownEvent(ButtonCode(e.Button), ShiftCode(), e.X, e.Y))
+            If SendMouseDown Then Fire(Sub() RaiseEvent MouseDownEvent(Me, New _DMapEvents_MouseDownEvent(ButtonCode(e.Button), ShiftCode(), e.X, e.Y)))
             If e.Button = MouseButtons.Left And m_CursorMode = tkCursorMode.cmPan Then
                 m_PanStart = e.Location
                 m_PanExtents = m_Extents
@@ -903,13 +917,13 @@ Namespace AxMapWinGIS
                 m_Extents = Panned(e.Location)
                 Invalidate()
             End If
-            RaiseEvent MouseMoveEvent(Me, New _DMapEvents_MouseMoveEvent(ButtonCode(e.Button), ShiftCode(), e.X, e.Y))
+            Fire(Sub() RaiseEvent MouseMoveEvent(Me, New _DMapEvents_MouseMoveEvent(ButtonCode(e.Button), ShiftCode(), e.X, e.Y)))
         End Sub
 
         ''' <summary>A click zooms in or out around the clicked point; a pan drag ends where the button is let go.</summary>
         Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
             MyBase.OnMouseUp(e)
-            If SendMouseUp Then RaiseEvent MouseUpEvent(Me, New _DMapEvents_MouseUpEvent(ButtonCode(e.Button), ShiftCode(), e.X, e.Y))
+            If SendMouseUp Then Fire(Sub() RaiseEvent MouseUpEvent(Me, New _DMapEvents_MouseUpEvent(ButtonCode(e.Button), ShiftCode(), e.X, e.Y)))
             If e.Button <> MouseButtons.Left Then Return
             If m_PanExtents IsNot Nothing Then
                 Dim start As MapWinGIS.Extents = m_PanExtents
@@ -934,7 +948,7 @@ Namespace AxMapWinGIS
 
         Protected Overrides Sub OnDoubleClick(ByVal e As EventArgs)
             MyBase.OnDoubleClick(e)
-            RaiseEvent DblClick(Me, EventArgs.Empty)
+            Fire(Sub() RaiseEvent DblClick(Me, EventArgs.Empty))
         End Sub
 #End Region
 

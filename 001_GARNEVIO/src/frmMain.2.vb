@@ -223,7 +223,7 @@ Partial Public Class frmMain
     ''' m_GroupHandle is the group last clicked or the group of the last selected layer. The context
     ''' menu acts on it.
     ''' </summary>
-    Private Sub Legend1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Legend1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Legend1.MouseDown
         '把右鍵選單顯示在滑鼠位置上
         If e.Button = MouseButtons.Right Then
             'group context menu 
@@ -246,11 +246,11 @@ Partial Public Class frmMain
     End Sub
 
 
-    Private Sub legend1_GroupMouseDown(ByVal Handle As Integer, ByVal button As System.Windows.Forms.MouseButtons)
+    Private Sub legend1_GroupMouseDown(ByVal Handle As Integer, ByVal button As System.Windows.Forms.MouseButtons) Handles Legend1.GroupMouseDown
         m_GroupHandle = Handle
     End Sub
 
-    Private Sub legend1_LayerSelected(ByVal Handle As Integer)
+    Private Sub legend1_LayerSelected(ByVal Handle As Integer) Handles Legend1.LayerSelected
         '設定組圖手柄為新群組的組圖手柄
         m_GroupHandle = Legend1.Layers.GroupOf(Handle)
     End Sub

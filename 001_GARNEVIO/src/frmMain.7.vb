@@ -275,12 +275,12 @@ Partial Public Class frmMain
         frmGPS.Show()
     End Sub
 
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapZoomIn.Click
         mapMain.MapCursor = tkCursor.crsrMapDefault
         mapMain.CursorMode = tkCursorMode.cmZoomIn
     End Sub
 
-    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapZoomOut.Click
         mapMain.MapCursor = tkCursor.crsrMapDefault
         mapMain.CursorMode = tkCursorMode.cmZoomOut
     End Sub
@@ -290,11 +290,11 @@ Partial Public Class frmMain
         mapMain.CursorMode = tkCursorMode.cmPan
     End Sub
 
-    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapZoomToAll.Click
         mapMain.ZoomToMaxExtents()
     End Sub
 
-    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MapZoomPreView.Click
         mapMain.ZoomToPrev()
     End Sub
 

@@ -1,0 +1,112 @@
+Imports System.Reflection
+Imports MapWinGIS
+
+''' <summary>A test on the running main window, with a folder of its own for the files it makes.</summary>
+Public MustInherit Class MainWindowTest
+    Implements IDisposable
+
+    Protected ReadOnly Main As GARNEVIO.frmMain
+    Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "garnevio-" & Guid.NewGuid().ToString("N"))
+
+    Protected Sub New()
+        Directory.CreateDirectory(Folder)
+        Main = Program.Start()
+    End Sub
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Folder, True)
+    End Sub
+
+    ''' <summary>A click of the left button on the map, at pixels (x, y).</summary>
+    Protected Sub ClickMap(ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
+        Ui.Run(Sub()
+                   Mouse(Main.mapMain, "OnMouseMove", button, x, y)
+                   Mouse(Main.mapMain, "OnMouseDown", button, x, y)
+                   Mouse(Main.mapMain, "OnMouseUp", button, x, y)
+               End Sub)
+    End Sub
+
+    Protected Sub MoveOnMap(ByVal x As Integer, ByVal y As Integer, Optional ByVal button As MouseButtons = MouseButtons.None)
+        Ui.Run(Sub() Mouse(Main.mapMain, "OnMouseMove", button, x, y))
+    End Sub
+
+    Protected Shared Sub Mouse(ByVal target As Control, ByVal method As String, ByVal button As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {New MouseEventArgs(button, 1, x, y, 0)})
+    End Sub
+
+    Protected Shared Sub DoubleClick(ByVal target As Control)
+        target.GetType().GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>The map's extents as xMin, yMin, xMax, yMax.</summary>
+    Protected Function MapBox() As Double()
+        Return Ui.Run(Function()
+                          Dim ext As Extents = Main.mapMain.Extents
+                          Return New Double() {ext.xMin, ext.yMin, ext.xMax, ext.yMax}
+                      End Function)
+    End Function
+
+    ''' <summary>The handle of the layer of this name, or -1.</summary>
+    Protected Function LayerNamed(ByVal name As String) As Integer
+        Return Ui.Run(Function() Enumerable.Range(0, 100).Where(Function(h) Main.mapMain.LayerName(h) = name).DefaultIfEmpty(-1).First())
+    End Function
+End Class
+
+''' <summary>Layers written as the program's imports write them.</summary>
+Public NotInheritable Class TestData
+    Public Const DataKey As String = "<ENCRYPTION_KEY>"
+    Public Shared ReadOnly LandMapFields() As String = {"縣市", "鄉鎮市區", "事務所", "段代碼", "段", "小段", "地號", "計算面積", "登記面積", "地目", "視中心X", "視中心Y"}
+
+    ''' <summary>A square ring with its lower left corner at (x, y).</summary>
+    Public Shared Function Square(ByVal x As Double, ByVal y As Double, ByVal size As Double) As Shape
+        Dim shp As New Shape
+        shp.Create(ShpfileType.SHP_POLYGON)
+        For Each c As Double() In {New Double() {x, y}, New Double() {x, y + size}, New Double() {x + size, y + size}, New Double() {x + size, y}, New Double() {x, y}}
+            shp.InsertPoint(New MapWinGIS.Point With {.x = c(0), .y = c(1)}, shp.numPoints)
+        Next
+        Return shp
+    End Function
+
+    ''' <summary>
+    ''' A land map of 100 m square parcels side by side from (250000, 2700000), numbered 1, 2, ...,
+    ''' with the import's twelve fields (地號 encrypted, the view centre in 視中心X/Y) and, when asked,
+    ''' the import's .lbt labels and .lbs style.
+    ''' </summary>
+    Public Shared Function LandMap(ByVal shpPath As String, Optional ByVal parcels As Integer = 3, Optional ByVal withLabels As Boolean = True) As String
+        Dim sf As New Shapefile
+        sf.CreateNew(shpPath, ShpfileType.SHP_POLYGON)
+        For i As Integer = 0 To LandMapFields.Length - 1
+            sf.EditInsertField(New Field With {.Name = LandMapFields(i), .Type = FieldType.STRING_FIELD, .Width = 32}, i)
+        Next
+        Dim lbt As String = ""
+        For i As Integer = 0 To parcels - 1
+            Dim x As Double = 250000 + i * 100, index As Integer = i
+            sf.EditInsertShape(Square(x, 2700000, 100), index)
+            Dim values() As String = {"臺北市", "大安區", "大安地政", "0001", "學府", "", YSTCTools.YSTCTools.Encrypt(CStr(i + 1), DataKey), "10000", "10000", "建", CStr(x + 50), "2700050"}
+            For f As Integer = 0 To values.Length - 1
+                sf.EditCellValue(f, index, values(f))
+            Next
+            lbt &= (x + 50) & ",2700050,0," & (i + 1) & vbCrLf
+        Next
+        sf.StopEditingShapes(True, True)
+        If withLabels Then
+            File.WriteAllText(Path.ChangeExtension(shpPath, ".lbt"), lbt)
+            File.WriteAllLines(Path.ChangeExtension(shpPath, ".lbs"), {"5000,1,", "1", "6", "1", "Arial", "11.25", "10", "20", "30", "0", "255", "255", "255", "0", "255", "255", "255", "40", "50", "60", "1", "0"})
+        End If
+        Return shpPath
+    End Function
+
+    ''' <summary>Polygons with one text field, 名稱, holding "p0", "p1", ...</summary>
+    Public Shared Function Polygons(ByVal shpPath As String, ByVal x As Double, ByVal y As Double, Optional ByVal count As Integer = 2) As String
+        Dim sf As New Shapefile
+        sf.CreateNew(shpPath, ShpfileType.SHP_POLYGON)
+        sf.EditInsertField(New Field With {.Name = "名稱", .Type = FieldType.STRING_FIELD, .Width = 20}, 0)
+        For i As Integer = 0 To count - 1
+            Dim index As Integer = i
+            sf.EditInsertShape(Square(x + i * 50, y, 40), index)
+            sf.EditCellValue(0, index, "p" & i)
+        Next
+        sf.StopEditingShapes(True, True)
+        Return shpPath
+    End Function
+End Class
