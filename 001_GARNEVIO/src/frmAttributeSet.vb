@@ -348,7 +348,7 @@ Public Class frmAttributeSet
                     ' holds the decrypted text, so reloading it needs no key.
                     If chk And cbField1.Text = "地號" Then
                         '地號顯示多號必須解密之後根據解密之後的新值顯示
-                        ShapeString = YSTCTools.YSTCTools.Decrypt(csValue, "DECRYPT_KEY_PLACEHOLDER")
+                        ShapeString = YSTCTools.YSTCTools.Decrypt(csValue, "<ENCRYPTION_KEY>")
                         '*******新增文字標籤 by 欄位一資料********
                         '* 列為第二行的資料
                         frmMain.mapMain.AddLabelEx(LayerHandle, ShapeString, FontColor, dX, dY, Field1TxtPosition, dA)

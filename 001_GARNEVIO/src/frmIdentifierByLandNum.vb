@@ -36,7 +36,7 @@ Public Class frmIdentifierByLandNum
                             ' Items are added in shape order, so a combo index is also a shape
                             ' index. btOK_Click relies on this, so the list must not be sorted or
                             ' filtered.
-                            Me.cbLandID.Items.Add(YSTCTools.YSTCTools.Decrypt(LandID, "<encryption-key>"))
+                            Me.cbLandID.Items.Add(YSTCTools.YSTCTools.Decrypt(LandID, "<ENCRYPTION_KEY>"))
                         Next
                     ElseIf sf.Field(10).Name <> "視中心X" Or sf.Field(11).Name <> "視中心Y" Then
                         MsgBox("該圖層不是本程式所認可的地籍圖格式!" + vbLf + "請使用依欄位查詢方式進行查詢!", , "注意!")
@@ -98,7 +98,7 @@ Public Class frmIdentifierByLandNum
                 ' The typed number is encrypted with the same key and compared to the stored
                 ' column 6 value, so only an exact match is found. If nothing matches, nothing is
                 ' shown and no message appears.
-                vb6ID = YSTCTools.YSTCTools.Encrypt(Me.tbLindNumInstert.Text, "<encryption-key>")
+                vb6ID = YSTCTools.YSTCTools.Encrypt(Me.tbLindNumInstert.Text, "<ENCRYPTION_KEY>")
                 For i = 0 To sf.NumShapes - 1
                     If vb6ID = sf.CellValue(6, i) Then
                         showIdentiferData(i, xCenter, yCenter)
@@ -146,7 +146,7 @@ Public Class frmIdentifierByLandNum
                     ' The parcel number is stored encrypted and is decrypted only for display.
                     If FieldName = "地號" Then
                         Dim LandID As String = sf.CellValue(i, shp)
-                        Dim LandEncode As String = YSTCTools.YSTCTools.Decrypt(LandID, "<encryption-key>")
+                        Dim LandEncode As String = YSTCTools.YSTCTools.Decrypt(LandID, "<ENCRYPTION_KEY>")
                         inRow("資料") = LandEncode
                     Else
                         inRow("資料") = sf.CellValue(i, shp)

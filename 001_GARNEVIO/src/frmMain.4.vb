@@ -160,7 +160,7 @@ Partial Public Class frmMain
                                 ' fields are shown as stored.
                                 If str = "地號" Then
                                     codeStr = sFile.CellValue(i, r)
-                                    decodeStr = YSTCTools.YSTCTools.Decrypt(codeStr, "DECRYPT_KEY_PLACEHOLDER")
+                                    decodeStr = YSTCTools.YSTCTools.Decrypt(codeStr, "<ENCRYPTION_KEY>")
                                     dataRow(i) = decodeStr
                                 Else
                                     dataRow(i) = sFile.CellValue(i, r)
@@ -223,7 +223,7 @@ Partial Public Class frmMain
                     Else
                         If str = "地號" Then
                             codeStr = myShapefile.CellValue(IN1, shapes(shp))
-                            decodeStr = YSTCTools.YSTCTools.Decrypt(codeStr, "DECRYPT_KEY_PLACEHOLDER")
+                            decodeStr = YSTCTools.YSTCTools.Decrypt(codeStr, "<ENCRYPTION_KEY>")
                             DR("資料") = decodeStr
                         Else
                             DR("資料") = myShapefile.CellValue(IN1, shapes(shp))

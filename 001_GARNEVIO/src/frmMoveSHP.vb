@@ -254,7 +254,7 @@ Public Class frmMoveSHP
             ' Writes one line per shape as eyeX,eyeY,0,label, e.g. "100.15,250.3,0,A1". The angle
             ' is always 0, and showLabel splits on commas, so only the text before a comma in a
             ' label is read back.
-            strText = strText & strEyeX & "," & strEyeY & ",0," & YSTCTools.YSTCTools.Decrypt(strIDValue, "<DECRYPT_KEY>") & vbCrLf
+            strText = strText & strEyeX & "," & strEyeY & ",0," & YSTCTools.YSTCTools.Decrypt(strIDValue, "<ENCRYPTION_KEY>") & vbCrLf
 
         Next M
 

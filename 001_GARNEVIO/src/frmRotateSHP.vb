@@ -236,7 +236,7 @@ Public Class frmRotateSHP
             X = CStr(m_objShapefile.CellValue(10, i))
             Y = CStr(m_objShapefile.CellValue(11, i))
             LBLtext = CStr(m_objShapefile.CellValue(6, i))
-            SHPName = SHPName & X & "," & Y & ",0," & YSTCTools.YSTCTools.Decrypt(LBLtext, "DECRYPT_KEY_PLACEHOLDER") & vbCrLf
+            SHPName = SHPName & X & "," & Y & ",0," & YSTCTools.YSTCTools.Decrypt(LBLtext, "<ENCRYPTION_KEY>") & vbCrLf
         Next
 
         Dim FileName As String = System.IO.Path.GetFileNameWithoutExtension(m_objShapefile.Filename)

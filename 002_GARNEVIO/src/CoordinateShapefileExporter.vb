@@ -137,7 +137,7 @@ Module CoordinateShapefileExporter
                     '解密內容
                     If Not IsNothing(modefy_sf.CellValue(6, h)) Then
                         Dim Enctext As String = modefy_sf.CellValue(6, h).ToString
-                        Dim Dectext As String = YSTCTools.YSTCTools.Decrypt(Enctext, "DECRYPTION_KEY_PLACEHOLDER")
+                        Dim Dectext As String = YSTCTools.YSTCTools.Decrypt(Enctext, "<ENCRYPTION_KEY>")
                         modefy_sf.EditCellValue(6, h, Dectext)
                     End If
 

@@ -34,7 +34,7 @@ Module Module2
 
             Dim LandId As String = oShapefile.CellValue(6, i).ToString
             ' The decrypted number is the placemark name and also appears in its description.
-            Dim LandIdID As String = YSTCTools.YSTCTools.Decrypt(LandId, "DECRYPT_KEY_PLACEHOLDER")
+            Dim LandIdID As String = YSTCTools.YSTCTools.Decrypt(LandId, "<ENCRYPTION_KEY>")
 
             Dim alldes As String = ""
 

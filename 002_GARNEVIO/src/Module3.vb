@@ -37,7 +37,7 @@ Module Module3
             Dim nickname As String = sf.CellValue(6, ShapeCount).ToString
             ' Column 6 is decoded into the parcel number. That number becomes the placemark name
             ' and the 地號 line.
-            Dim str As String = Decrypt(nickname, "DECRYPT_KEY_PLACEHOLDER")
+            Dim str As String = Decrypt(nickname, "<ENCRYPTION_KEY>")
             Dim content As String = ""
             content = content & "縣市 : " & sf.CellValue(0, ShapeCount).ToString & vbNewLine
             content = content & "鄉鎮市區 : " & sf.CellValue(1, ShapeCount).ToString & vbNewLine

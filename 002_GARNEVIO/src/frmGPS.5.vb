@@ -145,7 +145,7 @@ Partial Public Class frmGPS
                     ID = shpfile.CellValue(6, i)
                     ' Column 6 holds the parcel number in encrypted form; the .lbt cache stores it
                     ' decrypted.
-                    Dim ss As String = Decrypt(ID, "<encryption-key>")
+                    Dim ss As String = Decrypt(ID, "<ENCRYPTION_KEY>")
                     'Shp地號加密處理
                     Dim x, y As Double
                     ' A "None" coordinate in column 10 falls back to the shape's centroid, so
@@ -256,7 +256,7 @@ Partial Public Class frmGPS
         Dim a As Integer
         ' Matching compares ciphertexts, so a parcel is found only when Encrypt gives the same
         ' output for the same text as the value stored in column 6.
-        ID = Encrypt(cbLandID.Text, "<encryption-key>")
+        ID = Encrypt(cbLandID.Text, "<ENCRYPTION_KEY>")
         For i As Integer = 0 To shpfile.NumShapes - 1
             If ID = shpfile.CellValue(6, i) Then
                 a = i
@@ -276,7 +276,7 @@ Partial Public Class frmGPS
         Dim Town As String = shpfile.CellValue(1, a)
         Dim Section As String = shpfile.CellValue(4, a)
         Dim SectionName As String = shpfile.CellValue(5, a)
-        Dim LandName As String = Decrypt(shpfile.CellValue(6, a), "<encryption-key>")
+        Dim LandName As String = Decrypt(shpfile.CellValue(6, a), "<ENCRYPTION_KEY>")
 
         ' The sub-section part is left out when column 5 is empty; the text ends at the distance
         ' label and no distance is added here.

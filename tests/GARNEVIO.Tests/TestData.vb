@@ -110,3 +110,44 @@ Public NotInheritable Class TestData
         Return shpPath
     End Function
 End Class
+
+''' <summary>A parcel of a survey: its number, its boundary points ("+7" marks an arc point) and its .par row.</summary>
+Public Class SurveyParcel
+    Public Main, [Sub] As Integer
+    Public Points() As String
+    Public Area As Double = 10000
+    Public Use As String = "A"
+    Public LabelX, LabelY As Double
+End Class
+
+''' <summary>Cadastral survey files in the fixed columns that the land-map import reads.</summary>
+Public NotInheritable Class Survey
+    Private Shared ReadOnly Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+
+    ''' <summary>Writes name.COA (points), name.bnp (boundaries) and name.par (parcels) in the folder and returns the .COA.</summary>
+    Public Shared Function Write(ByVal folder As String, ByVal name As String, ByVal points As Dictionary(Of Integer, Double()), ByVal parcels As IEnumerable(Of SurveyParcel), Optional ByVal highestPoint As Integer = 0) As String
+        Dim coa As New List(Of String) From {name & Math.Max(highestPoint, points.Keys.Max()).ToString("00000")}
+        For Each p In points.OrderBy(Function(q) q.Key)
+            coa.Add(p.Key.ToString("00000") & " " & p.Value(1).ToString("F3", Inv).PadLeft(16) & " " & p.Value(0).ToString("F3", Inv).PadLeft(15))
+        Next
+        Dim bnp As New List(Of String) From {name & " BOUNDARIES"}
+        Dim par As New List(Of String) From {name & " PARCELS"}
+        For Each parcel As SurveyParcel In parcels
+            Dim slots As List(Of String) = parcel.Points.Select(Function(p) If(p.StartsWith("+"), "+" & CInt(p.Substring(1)).ToString("00000"), " " & CInt(p).ToString("00000"))).ToList()
+            For line As Integer = 0 To (slots.Count - 1) \ 11
+                Dim head As String = If(line = 0, parcel.Main.ToString("0000") & parcel.Sub.ToString("0000") & "   " & slots.Count.ToString("0000"), New String(" "c, 15))
+                bnp.Add(head & String.Concat(slots.Skip(line * 11).Take(11)))
+            Next
+            par.Add(New String(" "c, 12) & parcel.Area.ToString("F2", Inv).PadLeft(10) & parcel.Main.ToString("0000") & parcel.Sub.ToString("0000") & parcel.Area.ToString("F2", Inv).PadLeft(10) & parcel.Use & "  " & parcel.LabelY.ToString("F1", Inv).PadLeft(9) & parcel.LabelX.ToString("F1", Inv).PadLeft(8))
+        Next
+        File.WriteAllLines(Path.Combine(folder, name & ".COA"), coa)
+        File.WriteAllLines(Path.Combine(folder, name & ".bnp"), bnp)
+        File.WriteAllLines(Path.Combine(folder, name & ".par"), par)
+        Return Path.Combine(folder, name & ".COA")
+    End Function
+
+    ''' <summary>A row of References\letter.txt for the section, with its shift mode and offsets.</summary>
+    Public Shared Function ReferenceRow(ByVal name As String, ByVal city As String, ByVal district As String, ByVal section As String, ByVal mode As Integer, Optional ByVal dx As Double = 0, Optional ByVal dy As Double = 0) As String
+        Return String.Join(",", {name.Substring(0, 1), city, name.Substring(0, 2), "大安", section, district, name.Substring(2, 4), section, "", CStr(mode), dx.ToString(Inv), dy.ToString(Inv), ""})
+    End Function
+End Class

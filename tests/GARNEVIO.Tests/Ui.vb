@@ -11,6 +11,8 @@ Imports System.Threading
 Public NotInheritable Class Ui
     Private Shared ReadOnly m_Ready As New ManualResetEvent(False)
     Private Shared m_Invoker As Control
+    Private Shared m_Watch As Threading.Timer
+    Private Shared m_Posted As Integer
     Private Shared ReadOnly m_Handlers As New List(Of Func(Of Form, Boolean))
     Private Shared ReadOnly m_Seen As New HashSet(Of Form)
 
@@ -30,12 +32,23 @@ Public NotInheritable Class Ui
     Private Shared Sub MessageLoop()
         Dim invoker As New Control
         invoker.CreateControl()
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 50}
-        AddHandler timer.Tick, AddressOf AnswerDialogs
-        timer.Start()
         m_Invoker = invoker
+        m_Watch = New Threading.Timer(AddressOf Watch, Nothing, 50, 50)
         m_Ready.Set()
         Application.Run()
+    End Sub
+
+    ''' <summary>
+    ''' Asks the forms' thread to look at its windows. The call is posted, so that it also runs in
+    ''' the message loop of a dialog opened from inside an answer.
+    ''' </summary>
+    Private Shared Sub Watch(ByVal state As Object)
+        If Interlocked.Exchange(m_Posted, 1) = 0 Then
+            m_Invoker.BeginInvoke(Sub()
+                                      Interlocked.Exchange(m_Posted, 0)
+                                      AnswerDialogs()
+                                  End Sub)
+        End If
     End Sub
 
     ''' <summary>Runs the action on the forms' thread and hands back what it throws.</summary>
@@ -133,7 +146,7 @@ Public NotInheritable Class Ui
         Return If(owner Is Nothing, Nothing, owner.GetValue(f))
     End Function
 
-    Private Shared Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+    Private Shared Sub AnswerDialogs()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.Visible AndAlso Not m_Seen.Contains(f) Then
                 m_Seen.Add(f)
