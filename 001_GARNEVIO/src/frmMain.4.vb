@@ -18,8 +18,8 @@ Partial Public Class frmMain
         ByVal nXSrc As Integer, _
         ByVal nYSrc As Integer, _
         ByVal dwRop As Integer) As Boolean
-    Private Declare Function GetWindowDC Lib "user32.dll" (ByVal hwnd As Integer) As Integer
-    Private Declare Function GetDeviceCaps Lib "gdi32.dll" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
+    Private Declare Function GetWindowDC Lib "user32" (ByVal hwnd As Integer) As Integer
+    Private Declare Function GetDeviceCaps Lib "gdi32" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
 
     Private Sub mnuExportToBitMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExportToBitMap.Click
 
@@ -92,11 +92,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' End stops the process at once, and form closing events do not run.
     ''' </summary>
-    Private Sub MenuExit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuExit.Click
         End
     End Sub
 
-    Private Sub OpenAttributeData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenAttributeData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenAttributeData.Click
         PopulateTable()
 
     End Sub
@@ -242,12 +242,12 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub IdentifierByLandNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub IdentifierByLandNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IdentifierByLandNum.Click
         frmIdentifierByLandNum.ShowDialog()
 
     End Sub
 
-    Private Sub IdentifierByField_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub IdentifierByField_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IdentifierByField.Click
         frmIdentifierByField.ShowDialog()
     End Sub
 
@@ -371,7 +371,7 @@ Partial Public Class frmMain
         End If
 
     End Sub
-    Private Sub MenuSaveAs_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub MenuSaveAs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuSaveAs.Click
         SaveAsProj()
 
     End Sub

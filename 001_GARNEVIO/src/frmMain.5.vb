@@ -140,7 +140,7 @@ Partial Public Class frmMain
 
     End Function
 
-    Private Sub AddLandMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AddLandMap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddLandMap.Click
         Add_LandMap()
     End Sub
 

@@ -10,7 +10,7 @@ Partial Public Class frmMain
     Friend WithEvents PrintPreviewDialog As System.Windows.Forms.PrintPreviewDialog
     Friend WithEvents PageSetupDialog As System.Windows.Forms.PageSetupDialog
 
-    Dim printpagesetting As PageSettings '定義頁面設定值
+    Dim printpagesetting As New PageSettings '定義頁面設定值
     Dim m_objShapefile As Shapefile
     Dim m_dblDestinyX As Double
     Dim m_dblDestinyY As Double
@@ -169,11 +169,11 @@ Partial Public Class frmMain
         OpenFileDialog1.Title = "CSV點位資料檔(*.CSV)"
     End Sub
 
-    Private Sub LBAttributeSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LBAttributeSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LBAttributeSet.Click
         frmAttributeSet.ShowDialog()
     End Sub
 
-    Private Sub MenuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrint.Click
         PrintMap()
     End Sub
     Private Sub PrintMap()
@@ -240,7 +240,7 @@ Partial Public Class frmMain
         ev.HasMorePages = False
     End Sub
 
-    Private Sub MenuPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub MenuPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuPrintPreview.Click
         PrintPreview()
     End Sub
     Private Sub PrintPreview()
@@ -258,7 +258,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub mnuPageSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuPageSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPageSet.Click
         PrintPageSet()
     End Sub
     Private Sub PrintPageSet()
@@ -311,7 +311,7 @@ Partial Public Class frmMain
     Private Sub IconOpenProj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IconOpenProj.Click
         OpenOldProj()
     End Sub
-    Private Sub IconSaveProj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub IconSaveProj_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles IconSaveProj.Click
         SaveProj()
     End Sub
 
@@ -405,7 +405,7 @@ Partial Public Class frmMain
         PopulateTable()
     End Sub
 
-    Private Sub PrintByScale_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PrintByScale_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintByScale.Click
         frmPrintByScale.ShowDialog()
     End Sub
 

@@ -5,6 +5,17 @@ Public NotInheritable Class Program
     Public Const DataDir As String = "/RenvaRia"
 
     ''' <summary>
+    ''' Run as "GARNEVIO.Tests.exe click ControlName": starts the main window and clicks that menu
+    ''' item or toolbar button, for a job that ends the process. Returns 3 if the process goes on.
+    ''' </summary>
+    Public Shared Function Main(ByVal args() As String) As Integer
+        If args.Length <> 2 OrElse args(0) <> "click" Then Return 2
+        Dim window As GARNEVIO.frmMain = Start()
+        Ui.Run(Sub() DirectCast(window.GetType().GetProperty(args(1), BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(window), ToolStripItem).PerformClick())
+        Return 3
+    End Function
+
+    ''' <summary>
     ''' Drops the forms an earlier test used, then shows the default frmMain, the one that
     ''' My.Application makes the main form. Its Load shows the licence window, which is closed as a
     ''' user closes it, and then finds the data folder.

@@ -114,7 +114,7 @@ Public NotInheritable Class Ui
                                Dim dialog As FileDialog = TryCast(DialogOwner(f), FileDialog)
                                If dialog Is Nothing Then Return False
                                If names.Length = 0 Then
-                                   f.DialogResult = DialogResult.Cancel
+                                   Field(Of Button)(dialog, "cancelButton").PerformClick()
                                Else
                                    Field(Of ComboBox)(dialog, "fileNameComboBox").Text = If(names.Length = 1, names(0), String.Join(" ", names.Select(Function(n) """" & n & """")))
                                    Field(Of Button)(dialog, "openSaveButton").PerformClick()
@@ -132,9 +132,34 @@ Public NotInheritable Class Ui
         Messages.Clear()
     End Sub
 
-    Private Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
-        Return DirectCast(owner.GetType().BaseType.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(owner), T)
+    ''' <summary>A private field of a library object, such as a control of a common dialog.</summary>
+    Public Shared Function Field(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Dim type As Type = owner.GetType()
+        While type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing
+            type = type.BaseType
+        End While
+        Return DirectCast(type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(owner), T)
     End Function
+
+    ''' <summary>The next common dialog of this type (page setup, print) is handed to the action, with its window.</summary>
+    Public Shared Sub WhenDialog(Of T As CommonDialog)(ByVal answer As Action(Of T, Form))
+        SyncLock m_Handlers
+            m_Handlers.Add(Function(f)
+                               If TypeOf DialogOwner(f) IsNot T Then Return False
+                               answer(DirectCast(DialogOwner(f), T), f)
+                               Return True
+                           End Function)
+        End SyncLock
+    End Sub
+
+    ''' <summary>Lets the forms' thread handle its messages until the condition holds.</summary>
+    Public Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30)
+        Dim until As Date = Now.AddSeconds(seconds)
+        While Not condition() And Now < until
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
 
     Private Shared Function IsMessageBox(ByVal f As Form) As Boolean
         Return f.GetType().Name = "MessageBoxForm"
@@ -150,6 +175,8 @@ Public NotInheritable Class Ui
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.Visible AndAlso Not m_Seen.Contains(f) Then
                 m_Seen.Add(f)
+                RemoveHandler f.VisibleChanged, AddressOf Forget
+                AddHandler f.VisibleChanged, AddressOf Forget
                 If IsMessageBox(f) Then
                     Messages.Add(f.Text & ": " & f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
                 End If
@@ -164,6 +191,11 @@ Public NotInheritable Class Ui
         m_Seen.RemoveWhere(Function(f) f.IsDisposed Or Not f.Visible)
     End Sub
 
+    ''' <summary>A window that hides is answered again when it is shown again.</summary>
+    Private Shared Sub Forget(ByVal sender As Object, ByVal e As EventArgs)
+        If Not DirectCast(sender, Form).Visible Then m_Seen.Remove(DirectCast(sender, Form))
+    End Sub
+
     ''' <summary>What a user does with a window no test asked about: closes the licence window, takes a message box's default, cancels a common dialog.</summary>
     Private Shared Sub AnswerAsUser(ByVal f As Form)
         If TypeOf f Is GARNEVIO.frmProductLicenses Then
@@ -171,6 +203,8 @@ Public NotInheritable Class Ui
         ElseIf IsMessageBox(f) Then
             Dim buttons As MessageBoxButtons = f.GetType().GetField("msgbox_buttons", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)
             f.DialogResult = If(buttons = MessageBoxButtons.OK, DialogResult.OK, If(buttons = MessageBoxButtons.OKCancel, DialogResult.Cancel, DialogResult.No))
+        ElseIf TypeOf DialogOwner(f) Is FileDialog Then
+            Field(Of Button)(DialogOwner(f), "cancelButton").PerformClick()
         ElseIf DialogOwner(f) IsNot Nothing Then
             f.DialogResult = DialogResult.Cancel
         End If
