@@ -416,17 +416,11 @@ Namespace MapWinGIS
             End Select
         End Function
 
-        ''' <summary>A sidecar file (.shx, .dbf) written in the same letter case as the .shp's extension.</summary>
-        Private Shared Function Sidecar(ByVal shpPath As String, ByVal ext As String) As String
-            Dim shpExt As String = IO.Path.GetExtension(shpPath)
-            Return IO.Path.ChangeExtension(shpPath, If(shpExt = shpExt.ToUpper, ext.ToUpper, ext))
-        End Function
-
         Private Sub ReadFile(ByVal path As String)
             Dim options As New Shapefiles.Readers.ShapefileReaderOptions With {.Encoding = Big5, .GeometryBuilderMode = Shapefiles.Readers.GeometryBuilderMode.IgnoreInvalidShapes}
             Dim fields As New List(Of MapWinGIS.Field), shapes As New List(Of MapWinGIS.Shape), rows As New List(Of List(Of Object))
             Dim type As ShpfileType
-            Using shp As IO.Stream = IO.File.OpenRead(path), dbf As IO.Stream = IO.File.OpenRead(Sidecar(path, ".dbf"))
+            Using shp As IO.Stream = IO.File.OpenRead(path), dbf As IO.Stream = IO.File.OpenRead(IO.Path.ChangeExtension(path, ".dbf"))
                 Using reader As Shapefiles.Readers.ShapefileReader = NetTopologySuite.IO.Esri.Shapefile.OpenRead(shp, dbf, options)
                     type = FromEsri(reader.ShapeType)
                     For Each f As DbfField In reader.Fields
@@ -463,7 +457,7 @@ Namespace MapWinGIS
                 End Select
             Next
             Dim options As New Shapefiles.Writers.ShapefileWriterOptions(ToEsri(m_Type), dbfFields.ToArray()) With {.Encoding = Big5}
-            Using shp As IO.Stream = IO.File.Create(path), shx As IO.Stream = IO.File.Create(Sidecar(path, ".shx")), dbf As IO.Stream = IO.File.Create(Sidecar(path, ".dbf"))
+            Using shp As IO.Stream = IO.File.Create(path), shx As IO.Stream = IO.File.Create(IO.Path.ChangeExtension(path, ".shx")), dbf As IO.Stream = IO.File.Create(IO.Path.ChangeExtension(path, ".dbf"))
                 Using writer As Shapefiles.Writers.ShapefileWriter = NetTopologySuite.IO.Esri.Shapefile.OpenWrite(shp, shx, dbf, Nothing, options)
                     For i As Integer = 0 To m_Shapes.Count - 1
                         writer.Geometry = ToGeometry(m_Shapes(i))

@@ -466,9 +466,7 @@ Partial Public Class frmMain
                 End If
                 If TypeOf mapMain.GetObject(Layers1) Is MapWinGIS.Shapefile Then
                     myShapefile = mapMain.GetObject(Layers1)
-                    ' The path is lowercased here, and OpenOldProj relies on that for its "shp"
-                    ' suffix test.
-                    description = System.IO.Path.GetFullPath(myShapefile.Filename).ToLower
+                    description = System.IO.Path.GetFullPath(myShapefile.Filename)
                     getLegendListToString = getLegendListToString & total2 & "  " & iindex & "," & description & vbNewLine
                     iindex = iindex + 1
                 Else
@@ -476,7 +474,7 @@ Partial Public Class frmMain
                     ' Every layer that is not a shapefile is treated as a MapWinGIS.Image.
                     tmpImage = mapMain.GetObject(Layers1)
 
-                    description = System.IO.Path.GetFullPath(tmpImage.Filename).ToLower
+                    description = System.IO.Path.GetFullPath(tmpImage.Filename)
                     getLegendListToString = getLegendListToString & total2 & "  " & iindex & "," & description & vbNewLine
                     iindex = iindex + 1
                 End If
@@ -559,14 +557,14 @@ Partial Public Class frmMain
                             Exit For
                         End If
                     Next
-                ElseIf cmdMsg.Substring(dataLength - 3, 3) = "shp" Then
+                ElseIf cmdMsg.Substring(dataLength - 3, 3).ToLower = "shp" Then
                     GroupNumber = cmdMsg.Substring(0, 1)
                     For i As Integer = 1 To dataLength
                         If cmdMsg.Substring(i, 1) = "," Then
                             i = i - 3
                             LayerGroup = cmdMsg.Substring(i, 3)
                             i = i + 4
-                            Data = cmdMsg.Substring(i, dataLength - i).ToLower
+                            Data = cmdMsg.Substring(i, dataLength - i)
                             Exit For
                         End If
                     Next
@@ -583,7 +581,7 @@ Partial Public Class frmMain
                             i = i - 3
                             LayerGroup = cmdMsg.Substring(i, 3)
                             i = i + 4
-                            Data = cmdMsg.Substring(i, dataLength - i).ToLower
+                            Data = cmdMsg.Substring(i, dataLength - i)
                             Exit For
                         End If
                     Next

@@ -180,26 +180,26 @@ Public Class frmMoveSHP
         ' FileNotFoundException out of this handler after the earlier copies have already been
         ' made.
         sourceFileSHP = New FileInfo(DIR & "\" & TFile & ".Shp.Bak")
-        sourceFileSHP.CopyTo(DIR & "\" & TFile & ".SHP", True)
+        sourceFileSHP.CopyTo(DIR & "\" & TFile & ".shp", True)
 
         sourceFileSHX = New FileInfo(DIR & "\" & TFile & ".Shx.Bak")
-        sourceFileSHX.CopyTo(DIR & "\" & TFile & ".SHX", True)
+        sourceFileSHX.CopyTo(DIR & "\" & TFile & ".shx", True)
 
         sourceFileDBF = New FileInfo(DIR & "\" & TFile & ".Dbf.Bak")
-        sourceFileDBF.CopyTo(DIR & "\" & TFile & ".DBF", True)
+        sourceFileDBF.CopyTo(DIR & "\" & TFile & ".dbf", True)
 
         sourceFileLBT = New FileInfo(DIR & "\" & TFile & ".Lbt.Bak")
-        sourceFileLBT.CopyTo(DIR & "\" & TFile & ".LBT", True)
+        sourceFileLBT.CopyTo(DIR & "\" & TFile & ".lbt", True)
 
         sourceFileLBS = New FileInfo(DIR & "\" & TFile & ".Lbs.Bak")
-        sourceFileLBS.CopyTo(DIR & "\" & TFile & ".LBS", True)
+        sourceFileLBS.CopyTo(DIR & "\" & TFile & ".lbs", True)
 
 
         ' Drops the stale layer, then adds the restored .SHP again as a visible layer with its
         ' labels.
         frmMain.Legend1.Layers.Remove(frmMain.Legend1.SelectedLayer) '移除Mapwin中的圖層
 
-        AddShapeFile(DIR & "\" & TFile & ".SHP", 1)
+        AddShapeFile(DIR & "\" & TFile & ".shp", 1)
 
         ' Keeps btEnd from rewriting the restored .lbt until a direction button clears this flag.
         chkMoveCancel = True

@@ -175,26 +175,26 @@ Public Class frmRotateSHP
         ' CopyTo overwrites the live file. If a backup is missing it throws, and any files already
         ' copied stay restored.
         Dim pathSHP As New FileInfo(shpath & "\" & shFileName & ".Shp.Bak")
-        pathSHP.CopyTo(shpath & "\" & shFileName & ".SHP", True)
+        pathSHP.CopyTo(shpath & "\" & shFileName & ".shp", True)
 
 
         Dim pathSHX As New FileInfo(shpath & "\" & shFileName & ".Shx.Bak")
-        pathSHX.CopyTo(shpath & "\" & shFileName & ".SHX", True)
+        pathSHX.CopyTo(shpath & "\" & shFileName & ".shx", True)
 
 
         Dim pathDBF As New FileInfo(shpath & "\" & shFileName & ".Dbf.Bak")
-        pathDBF.CopyTo(shpath & "\" & shFileName & ".DBF", True)
+        pathDBF.CopyTo(shpath & "\" & shFileName & ".dbf", True)
 
         Dim pathLBT As New FileInfo(shpath & "\" & shFileName & ".Lbt.Bak")
-        pathLBT.CopyTo(shpath & "\" & shFileName & ".LBT", True)
+        pathLBT.CopyTo(shpath & "\" & shFileName & ".lbt", True)
 
         Dim pathLBS As New FileInfo(shpath & "\" & shFileName & ".Lbs.Bak")
-        pathLBS.CopyTo(shpath & "\" & shFileName & ".LBS", True)
+        pathLBS.CopyTo(shpath & "\" & shFileName & ".lbs", True)
 
         ' The layer is removed and added again so the map shows the restored files. LV 1 makes it
         ' visible with its labels.
         frmMain.Legend1.Layers.Remove(frmMain.Legend1.SelectedLayer)
-        Call AddShapeFile(shpath & "\" & shFileName & ".SHP", 1)
+        Call AddShapeFile(shpath & "\" & shFileName & ".shp", 1)
         chkCancel = True
         frmMain.mapMain.ClearDrawing(0)
         frmMain.mapMain.Redraw()

@@ -463,7 +463,7 @@ Partial Public Class frmGPS
         Dim BufferStr As String = ""
         Dim shpfile As New MapWinGIS.Shapefile
         For Each foundFile As String In My.Computer.FileSystem.GetFiles _
-     (frmMain.DataDir & LandMap, FileIO.SearchOption.SearchTopLevelOnly, "*.SHP")
+     (frmMain.DataDir & LandMap, FileIO.SearchOption.SearchTopLevelOnly, "*.shp")
             shpfile.Open(foundFile)
             File_Xmin = shpfile.Extents.xMin
             File_Ymin = shpfile.Extents.yMin

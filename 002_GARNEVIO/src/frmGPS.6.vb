@@ -338,7 +338,7 @@ Partial Public Class frmGPS
                 End If
             Next
             If boolCadastralid = False Then
-                frmMain.AddShapeFile(frmMain.DataDir + "\GpsTrack\Layers\勘察計畫.shp", 1)
+                frmMain.AddShapeFile(frmMain.DataDir + "\GPSTrack\Layers\勘察計畫.shp", 1)
             End If
             GBbyLandID.Visible = False
             GBbyField.Visible = True

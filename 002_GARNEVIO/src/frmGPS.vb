@@ -152,7 +152,7 @@ Partial Public Class frmGPS
         End If
 
         '若無勘查計畫圖層，則顯示反灰色
-        If Not File.Exists(frmMain.DataDir & "\GpsTrack\Layers\" & "勘察計畫.shp") Then
+        If Not File.Exists(frmMain.DataDir & "\GPSTrack\Layers\" & "勘察計畫.shp") Then
             RBbyFoundPt.Enabled = False
         Else
             RBbyFoundPt.Enabled = True
