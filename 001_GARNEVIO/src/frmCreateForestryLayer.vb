@@ -14,15 +14,10 @@ Public Class frmCreateForestryLayer
         End If
         Try
             If tbForestryName.Text <> "" Then
-                Dim CheckForestryEachName As New System.IO.DirectoryInfo(frmMain.DataDir & "\Forestry\")                '設定查詢的路徑
-                Dim CheckForestryFileName As System.IO.FileInfo() = CheckForestryEachName.GetFiles("*.shp")                    '查詢檔案的總數
                 Dim reponse As String = ""
-                ' When the folder holds no .shp files this loop never runs, so nothing is created
-                ' and no message is shown.
-                For Each SHPfileName As System.IO.FileInfo In CheckForestryFileName
-                    ' The name comparison is case-sensitive, so names differing only in letter
-                    ' case count as different layers.
-                    If tbForestryName.Text & ".shp" <> SHPfileName.Name() Then
+                ' The new name is checked once, against the layer of that name in the folder.
+                For Each SHPfileName As System.IO.FileInfo In {New System.IO.FileInfo(frmMain.DataDir & "\Forestry\" & tbForestryName.Text & ".shp")}
+                    If Not SHPfileName.Exists Then
                         ForestrySHPfile = frmMain.DataDir & "\Forestry\" & tbForestryName.Text & ".shp"
                         createForestrySHP(ForestrySHPfile)                                       '進行Shapefile建立條件，源次在定義檔案的名稱，fld的名稱及格式
                         MsgBox("資料建立成功!", MsgBoxStyle.OkOnly, "完成")           '給予建立圖層成功的訊息

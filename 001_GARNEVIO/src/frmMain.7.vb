@@ -456,7 +456,7 @@ Partial Public Class frmMain
                 ' Selection mode is set before the move form opens so shapes can be picked on the
                 ' map.
                 mapMain.CursorMode = tkCursorMode.cmSelection
-                mapMain.MapCursor = tkCursor.crsrMapDefault '顯示自訂游標 
+                mapMain.MapCursor = tkCursor.crsrSizeAll '顯示自訂游標 
                 frmMoveSHP.Show()
             Else
                 ' Any layer that is not a Shapefile is treated as an image layer and refused.
