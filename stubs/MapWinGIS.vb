@@ -613,8 +613,9 @@ Namespace MapWinGIS
                 Return False
             End Try
             m_Filename = ImageFileName
-            Dim ext As String = IO.Path.GetExtension(ImageFileName)
-            For Each worldExt As String In {ext.Substring(0, 2) & ext.Substring(ext.Length - 1) & "w", ext & "w", ".wld"}
+            Dim ext As String = IO.Path.GetExtension(ImageFileName).ToLower
+            Dim world As String = ext.Substring(0, 2) & ext.Substring(ext.Length - 1) & "w"
+            For Each worldExt As String In {world, world.ToUpper, ext & "w", (ext & "w").ToUpper, ".wld"}
                 Dim worldFile As String = IO.Path.ChangeExtension(ImageFileName, worldExt)
                 If IO.File.Exists(worldFile) Then
                     Dim v() As Double = IO.File.ReadAllLines(worldFile).Where(Function(l) l.Trim() <> "").Select(Function(l) Double.Parse(l.Trim(), Globalization.CultureInfo.InvariantCulture)).ToArray()

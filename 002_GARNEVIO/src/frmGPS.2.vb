@@ -13,15 +13,15 @@ Partial Public Class frmGPS
 
     Dim data As String
     Dim AllGPS As String
-    Private _oldSatsID() As Int16
-    Private _oldSatsElev() As Int16
-    Private _oldSatsAzi() As Int16
-    Private _oldSatsSNR() As Int16
+    Private _oldSatsID(13) As Int16
+    Private _oldSatsElev(13) As Int16
+    Private _oldSatsAzi(13) As Int16
+    Private _oldSatsSNR(13) As Int16
     Dim draw_hnd2 As Integer
     Public chkGnssStarted As Boolean
     Dim chkComCourse As Boolean
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' Cleared on every tick, so it ends True only when a sentence in this buffer carried a
         ' course.
         chkComCourse = False
@@ -302,7 +302,6 @@ Partial Public Class frmGPS
             watcher.MovementThreshold = 1
         End If
         If chkGnssStarted = True Then
-            AddHandler watcher.PositionChanged, AddressOf watcher_PositionChanged
             AddHandler watcher.StatusChanged, AddressOf watcher_StatusChanged
             watcher.Start()
         Else
@@ -397,7 +396,7 @@ Partial Public Class frmGPS
                     frmMain.HDOP.Text = ""
                     ' The replayed points carry no accuracy, so a fixed 1 is used.
                     GpsErr = 1
-                    Dim commocord() As String = ConvertQ(X, Y).Split(",")
+                    Dim commocord() As String = ConvertQ(Y, X).Split(",")
                     degree = Course(commocord(0), commocord(1))
                     frmMain.lbNorth.Text = degree & " 度"
                     frmMain.VDOP.Text = "----公尺"

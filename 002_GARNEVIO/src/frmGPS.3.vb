@@ -24,7 +24,7 @@ Partial Public Class frmGPS
     Public GPSTrackXY As String
     Dim TrackIndex As Integer 'for GPTrackFile
     Dim draw_hand_track, draw_hand_track1 As Integer  'for track point
-    Dim track(,) As Double
+    Dim track(99, 1) As Double
 
     Dim IndexArray(,) As String
     Dim IndexArrayLength As Integer
@@ -382,7 +382,7 @@ Partial Public Class frmGPS
     End Sub
 
 
-    Private Sub btGPSstart_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btGPSstart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btGPSstart.Click
 
         frmMain.chkGPSopen = True
 

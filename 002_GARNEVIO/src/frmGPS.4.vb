@@ -78,7 +78,7 @@ Partial Public Class frmGPS
 
     End Sub
 
-    Private Sub btGPSclose_Click(sender As Object, e As EventArgs)
+    Private Sub btGPSclose_Click(sender As Object, e As EventArgs) Handles btGPSclose.Click
 
         Try
             frmMain.mnSetToFoundPoint.Enabled = True
@@ -282,7 +282,7 @@ Partial Public Class frmGPS
         Application.DoEvents()
     End Sub
 
-    Private Sub cbCity_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbCity_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbCity.SelectedIndexChanged
         Try
             Dim cCity As String = cbCity.SelectedItem.ToString
             cbCountry.Items.Clear()
@@ -300,7 +300,7 @@ Partial Public Class frmGPS
 
     End Sub
 
-    Private Sub cbCountry_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbCountry_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbCountry.SelectedIndexChanged
         Try
             Dim cCity As String = cbCountry.SelectedItem.ToString
             cbSectionName.Items.Clear()
@@ -417,9 +417,8 @@ Partial Public Class frmGPS
                             Dim iMaxX As Integer = CInt(MaxX1)
                             Dim iMaxY As Integer = CInt(MaxY1)
 
-                            ' Each line holds the path without its first 10 characters, then MinX,
-                            ' MinY, MaxX, MaxY.
-                            EcwIDX = EcwIDX & foundFile.Remove(0, 10) & "," & Math.Round(iMinX, 2) & "," & Math.Round(iMinY, 2) & "," & Math.Round(iMaxX, 2) & "," & Math.Round(iMaxY, 2) & vbCrLf
+                            ' Each line holds the path after DataDir, then MinX, MinY, MaxX, MaxY.
+                            EcwIDX = EcwIDX & foundFile.Remove(0, frmMain.DataDir.Length) & "," & Math.Round(iMinX, 2) & "," & Math.Round(iMinY, 2) & "," & Math.Round(iMaxX, 2) & "," & Math.Round(iMaxY, 2) & vbCrLf
                             aix.Close()
                         Next
                         If EcwIDX <> "" Then

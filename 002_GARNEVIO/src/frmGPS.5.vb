@@ -15,7 +15,7 @@ Partial Public Class frmGPS
 
     Dim Added As Boolean
 
-    Private Sub cbSectionName_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbSectionName_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbSectionName.SelectedIndexChanged
         Try
             cbLandID.Items.Clear()
             ' The section map path is DataDir\LandMap\city\county\section.shp, so all three combo
@@ -228,7 +228,7 @@ Partial Public Class frmGPS
 
     End Sub
 
-    Private Sub cbLandID_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub cbLandID_MouseClick(sender As Object, e As MouseEventArgs) Handles cbLandID.MouseClick
         If frmMain.sysType = "pad" Then
             ' On "pad" systems the parcel number is typed on a numeric keypad; anything other than
             ' OK leaves the text unchanged.
@@ -240,7 +240,7 @@ Partial Public Class frmGPS
         End If
     End Sub
 
-    Private Sub cbLandID_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbLandID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbLandID.SelectedIndexChanged
         Dim LayerNumByGroup As Integer = frmMain.Legend1.Groups(2).LayerCount
         Dim LayerHandle As Integer
         For i As Integer = 1 To LayerNumByGroup
@@ -387,7 +387,7 @@ Partial Public Class frmGPS
                                ByVal LandPointY As Double, ByVal draw_hndl As Integer)
     End Sub
 
-    Private Sub btMinWindow_Click(sender As Object, e As EventArgs)
+    Private Sub btMinWindow_Click(sender As Object, e As EventArgs) Handles btMinWindow.Click
         Me.WindowState = FormWindowState.Minimized
     End Sub
 
@@ -425,7 +425,7 @@ Partial Public Class frmGPS
         End If
     End Sub
 
-    Private Sub chkAutoInsertMaps_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkAutoInsertMaps_CheckedChanged(sender As Object, e As EventArgs) Handles chkAutoInsertMaps.CheckedChanged
         ' City and county stay selectable when maps are inserted automatically or when searching
         ' by parcel number.
         If chkAutoInsertMaps.CheckState = CheckState.Checked Then

@@ -8,7 +8,7 @@ Partial Public Class frmGPS
     Friend WithEvents chkShowTrack As System.Windows.Forms.CheckBox
 
 #Region "SaveGPSPoint"
-    Private Sub btnGpsPointSave_Click(sender As Object, e As EventArgs) '儲存至GPS資料夾
+    Private Sub btnGpsPointSave_Click(sender As Object, e As EventArgs) Handles btnGpsPointSave.Click '儲存至GPS資料夾
         Dim flPath As String = ""
         Dim s As Integer
         If Dir(frmMain.DataDir + "\GPSTrack\", FileAttribute.Directory) = "" Then
@@ -290,14 +290,14 @@ Partial Public Class frmGPS
         FileClose(2)
     End Sub
 
-    Private Sub RadioBtn_GNSS_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RadioBtn_GNSS_CheckedChanged(sender As Object, e As EventArgs) Handles RadioBtn_GNSS.CheckedChanged
         cbComPorts.Visible = False
         Label1.Visible = False
         Label2.Visible = True
         cbGPSmode.Visible = True
     End Sub
 
-    Private Sub RadioBtn_GPS_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RadioBtn_GPS_CheckedChanged(sender As Object, e As EventArgs) Handles RadioBtn_GPS.CheckedChanged
         cbComPorts.Visible = True
         Label1.Visible = True
         Label2.Visible = False
@@ -308,7 +308,7 @@ Partial Public Class frmGPS
 
 #Region "Public Function"
 
-    Private Sub chkShowTrack_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkShowTrack_CheckedChanged(sender As Object, e As EventArgs) Handles chkShowTrack.CheckedChanged
         If chkShowTrack.Checked = True Then
             chkDrawingTrack = True
         Else
@@ -317,7 +317,7 @@ Partial Public Class frmGPS
         End If
 
     End Sub
-    Private Sub RBbyFoundPt_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RBbyFoundPt_CheckedChanged(sender As Object, e As EventArgs) Handles RBbyFoundPt.CheckedChanged
         If RBbyFoundPt.Checked = True Then
             Label8.Visible = False
             cbSelectLayer.Visible = False
@@ -381,7 +381,7 @@ Partial Public Class frmGPS
     End Function
 
 
-    Private Sub TBx_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub TBx_MouseClick(sender As Object, e As MouseEventArgs) Handles TBx.MouseClick
         If frmMain.sysType = "pad" Then
             Dim keypad1 As New tsNumericKeypad.tsNumericKeypad
             Dim r = keypad1.ShowDialog()
@@ -393,7 +393,7 @@ Partial Public Class frmGPS
         End If
     End Sub
 
-    Private Sub TBy_MouseClick(sender As Object, e As MouseEventArgs)
+    Private Sub TBy_MouseClick(sender As Object, e As MouseEventArgs) Handles TBy.MouseClick
         If frmMain.sysType = "pad" Then
             Dim keypad1 As New tsNumericKeypad.tsNumericKeypad
             Dim r = keypad1.ShowDialog()

@@ -4,7 +4,7 @@ Partial Public Class frmGPS
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub cbBaudRate_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbBaudRate_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbBaudRate.SelectedIndexChanged
 
         ' Skipping when the selection matches the current rate avoids rewriting the file when the
         ' same rate is picked again.

@@ -41,7 +41,7 @@ Partial Public Class frmGPS
     Dim OtherMapField As Integer
     Dim OtherMapshp As Integer
 
-    Private Sub frmGPS_Load(sender As Object, e As EventArgs)
+    Private Sub frmGPS_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim portNames As String() = System.IO.Ports.SerialPort.GetPortNames
         Dim s1 As String = ""
         If File.Exists(frmMain.DataDir & "\GPSTrack\" & "Baud_Rate.dat") Then
@@ -160,7 +160,7 @@ Partial Public Class frmGPS
     End Sub
 
 
-    Private Sub RBbyLandID_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RBbyLandID_CheckedChanged(sender As Object, e As EventArgs) Handles RBbyLandID.CheckedChanged
         GBbyLandID.Visible = True
         GBbyField.Visible = False
         GBbyXY.Visible = False
@@ -183,7 +183,7 @@ Partial Public Class frmGPS
 
     End Sub
 
-    Private Sub RBbyXY_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RBbyXY_CheckedChanged(sender As Object, e As EventArgs) Handles RBbyXY.CheckedChanged
         GBbyLandID.Visible = False
         GBbyField.Visible = False
         GBbyXY.Visible = True
@@ -205,7 +205,7 @@ Partial Public Class frmGPS
             AutoInsterLandMap = False
         End If
     End Sub
-    Private Sub RBbyField_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub RBbyField_CheckedChanged(sender As Object, e As EventArgs) Handles RBbyField.CheckedChanged
         If RBbyField.Checked = True Then
             Label8.Visible = True
             cbSelectLayer.Visible = True
@@ -254,7 +254,7 @@ Partial Public Class frmGPS
         End If
     End Sub
     '---------選擇不同的專題圖層時，更新選定圖層的欄位名稱至欄位選項-----------
-    Private Sub cbSelectLayer_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbSelectLayer_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbSelectLayer.SelectedIndexChanged
         Try
             cbSelectField.Items.Clear()
 
@@ -288,7 +288,7 @@ Partial Public Class frmGPS
         End Try
     End Sub
 
-    Private Sub cbSelectField_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbSelectField_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbSelectField.SelectedIndexChanged
 
         cbSelectID.Items.Clear()
         Dim mapfield As Integer = cbSelectField.SelectedIndex
@@ -313,7 +313,7 @@ Partial Public Class frmGPS
         frmMain.mapMain.Extents = ext
     End Sub
 
-    Private Sub cbSelectID_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbSelectID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbSelectID.SelectedIndexChanged
         '------------------------等比例縮小至圖幅------------------------------------
         Dim mapfield As Integer = cbSelectField.SelectedIndex
         ' Full-width hyphens in the typed text become ASCII hyphens before comparing with field

@@ -6,20 +6,43 @@ Public NotInheritable Class Program
 
     ''' <summary>
     ''' Run as "GARNEVIO.Tests.exe click ControlName": starts the main window and clicks that menu
-    ''' item or toolbar button, for a job that ends the process. Returns 3 if the process goes on.
+    ''' item or toolbar button, for a job that ends the process; returns 3 if the process goes on.
+    ''' Run as "GARNEVIO.Tests.exe run TestClass Method": runs that test body in this process, for a
+    ''' job that needs the process started otherwise; returns 1 and writes the failure if it fails.
     ''' </summary>
     Public Shared Function Main(ByVal args() As String) As Integer
-        If args.Length <> 2 OrElse args(0) <> "click" Then Return 2
-        Dim window As GARNEVIO.frmMain = Start()
-        Ui.Run(Sub() DirectCast(window.GetType().GetProperty(args(1), BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(window), ToolStripItem).PerformClick())
-        Return 3
+        If args.Length = 2 AndAlso args(0) = "click" Then
+            Dim window As GARNEVIO.frmMain = Start()
+            Ui.Run(Sub() DirectCast(window.GetType().GetProperty(args(1), BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(window), ToolStripItem).PerformClick())
+            Return 3
+        ElseIf args.Length = 3 AndAlso args(0) = "run" Then
+            Dim test As Object = Activator.CreateInstance(GetType(Program).Assembly.GetType("GARNEVIO.Tests." & args(1)))
+            Try
+                test.GetType().GetMethod(args(2)).Invoke(test, Nothing)
+                Return 0
+            Catch ex As TargetInvocationException
+                Console.Error.WriteLine(ex.InnerException)
+                Return 1
+            Finally
+                DirectCast(test, IDisposable).Dispose()
+            End Try
+        End If
+        Return 2
     End Function
 
-    ''' <summary>
-    ''' Drops the forms an earlier test used, then shows the default frmMain, the one that
-    ''' My.Application makes the main form. Its Load shows the licence window, which is closed as a
-    ''' user closes it, and then finds the data folder.
-    ''' </summary>
+    ''' <summary>Runs a test body in a child process with the given environment; its failure comes back as this one's.</summary>
+    Public Shared Sub RunInChild(ByVal testClass As String, ByVal method As String, ByVal environment As Dictionary(Of String, String))
+        Dim start As New Diagnostics.ProcessStartInfo("mono", """" & GetType(Program).Assembly.Location & """ run " & testClass & " " & method) With {.UseShellExecute = False, .RedirectStandardError = True}
+        For Each pair In environment
+            start.EnvironmentVariables(pair.Key) = pair.Value
+        Next
+        Using child As Diagnostics.Process = Diagnostics.Process.Start(start)
+            Dim errors As String = child.StandardError.ReadToEnd()
+            Assert.True(child.WaitForExit(300000), "the child test did not end")
+            Assert.True(child.ExitCode = 0, errors)
+        End Using
+    End Sub
+
     Public Shared Function Start() As GARNEVIO.frmMain
         Directory.CreateDirectory(DataDir)
         Ui.Reset()

@@ -72,7 +72,7 @@ Public NotInheritable Class TestData
     ''' with the import's twelve fields (地號 encrypted, the view centre in 視中心X/Y) and, when asked,
     ''' the import's .lbt labels and .lbs style.
     ''' </summary>
-    Public Shared Function LandMap(ByVal shpPath As String, Optional ByVal parcels As Integer = 3, Optional ByVal withLabels As Boolean = True) As String
+    Public Shared Function LandMap(ByVal shpPath As String, Optional ByVal parcels As Integer = 3, Optional ByVal withLabels As Boolean = True, Optional ByVal west As Double = 250000) As String
         Dim sf As New Shapefile
         sf.CreateNew(shpPath, ShpfileType.SHP_POLYGON)
         For i As Integer = 0 To LandMapFields.Length - 1
@@ -80,7 +80,7 @@ Public NotInheritable Class TestData
         Next
         Dim lbt As String = ""
         For i As Integer = 0 To parcels - 1
-            Dim x As Double = 250000 + i * 100, index As Integer = i
+            Dim x As Double = west + i * 100, index As Integer = i
             sf.EditInsertShape(Square(x, 2700000, 100), index)
             Dim values() As String = {"臺北市", "大安區", "大安地政", "0001", "學府", "", YSTCTools.YSTCTools.Encrypt(CStr(i + 1), DataKey), "10000", "10000", "建", CStr(x + 50), "2700050"}
             For f As Integer = 0 To values.Length - 1
@@ -93,6 +93,22 @@ Public NotInheritable Class TestData
             File.WriteAllText(Path.ChangeExtension(shpPath, ".lbt"), lbt)
             File.WriteAllLines(Path.ChangeExtension(shpPath, ".lbs"), {"5000,1,", "1", "6", "1", "Arial", "11.25", "10", "20", "30", "0", "255", "255", "255", "0", "255", "255", "255", "40", "50", "60", "1", "0"})
         End If
+        Return shpPath
+    End Function
+
+    ''' <summary>Points with one text field, 名稱, holding "w0", "w1", ...</summary>
+    Public Shared Function Points(ByVal shpPath As String, ByVal ParamArray xy()() As Double) As String
+        Dim sf As New Shapefile
+        sf.CreateNew(shpPath, ShpfileType.SHP_POINT)
+        sf.EditInsertField(New Field With {.Name = "名稱", .Type = FieldType.STRING_FIELD, .Width = 20}, 0)
+        For i As Integer = 0 To xy.Length - 1
+            Dim shp As New Shape, index As Integer = i
+            shp.Create(ShpfileType.SHP_POINT)
+            shp.InsertPoint(New MapWinGIS.Point With {.x = xy(i)(0), .y = xy(i)(1)}, 0)
+            sf.EditInsertShape(shp, index)
+            sf.EditCellValue(0, index, "w" & i)
+        Next
+        sf.StopEditingShapes(True, True)
         Return shpPath
     End Function
 

@@ -1,0 +1,362 @@
+Imports System.Text.RegularExpressions
+Imports MapWinGIS
+
+''' <summary>
+''' GPS navigation from the GPS menu's window, fed by the receiver and location stand-ins and by the
+''' window's own test mode (a text file of positions replayed). The expected TWD97 coordinates come
+''' from Krüger's series for the zone (central meridian 121°E, scale 0.9999, false easting 250000).
+''' </summary>
+Public Class GpsTests
+    Inherits MainWindowTest
+
+    Private ReadOnly m_City As String = "測" & Guid.NewGuid().ToString("N").Substring(0, 5)
+    Private ReadOnly m_Kept As New Dictionary(Of String, Byte())
+    Private ReadOnly m_Made As New List(Of String)
+
+    Public Sub New()
+        Directory.CreateDirectory(Program.DataDir & "/LandMap")
+        For Each name As String In {"GpsInfo.ini", "Baud_Rate.dat", "AutoPlugIn.last", "GPSPoints.shp", "GPSPoints.shx", "GPSPoints.dbf", "GPSPoints.lbt", "GPSPoints.lbs", "Layers/勘察計畫.shp", "Layers/勘察計畫.shx", "Layers/勘察計畫.dbf"}
+            Dim file As String = Program.DataDir & "/GPSTrack/" & name
+            m_Kept(file) = If(IO.File.Exists(file), IO.File.ReadAllBytes(file), Nothing)
+            IO.File.Delete(file)
+        Next
+        Directory.CreateDirectory(Program.DataDir & "/GPSTrack/Layers")
+    End Sub
+
+    Public Overrides Sub Dispose()
+        For Each kept In m_Kept
+            If kept.Value Is Nothing Then File.Delete(kept.Key) Else File.WriteAllBytes(kept.Key, kept.Value)
+        Next
+        For Each made As String In m_Made
+            File.Delete(made)
+        Next
+        If Directory.Exists(Program.DataDir & "/LandMap/" & m_City) Then Directory.Delete(Program.DataDir & "/LandMap/" & m_City, True)
+        MyBase.Dispose()
+    End Sub
+
+    ''' <summary>Opens the GPS window with its automatic insertion of land maps and air photos turned off.</summary>
+    Private Function OpenGps() As GARNEVIO.frmGPS
+        Return Ui.Run(Function()
+                          Main.GPSCOMSetting.PerformClick()
+                          Dim gps As GARNEVIO.frmGPS = GARNEVIO.My.MyProject.Forms.frmGPS
+                          gps.chkAutoInsertMaps.Checked = False
+                          gps.chkAutoPlugInAirPhoto.Checked = False
+                          Return gps
+                      End Function)
+    End Function
+
+    ''' <summary>Starts the GPS in test mode on a file of "index,latitude,longitude" lines.</summary>
+    Private Sub Replay(ByVal gps As GARNEVIO.frmGPS, ByVal ParamArray positions()() As Double)
+        Dim file As String = Path.Combine(Folder, "positions.txt")
+        IO.File.WriteAllLines(file, positions.Select(Function(p, i) (i + 1) & "," & p(0).ToString(Globalization.CultureInfo.InvariantCulture) & "," & p(1).ToString(Globalization.CultureInfo.InvariantCulture)))
+        Ui.WhenFileDialog(file)
+        Ui.Run(Sub()
+                   gps.rbTestMode.Checked = True
+                   gps.btGPSstart.PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>The position shown on the GPS tab as TWD97 (E, N).</summary>
+    Private Function Twd97() As Double()
+        Dim m As Match = Regex.Match(Ui.Run(Function() Main.TWD97.Text), "N : (\S+)  E : (\S+)")
+        Return {CDbl(m.Groups(2).Value), CDbl(m.Groups(1).Value)}
+    End Function
+
+    ''' <summary>Within 5 cm.</summary>
+    Private Shared Sub Near(ByVal expected As Double, ByVal actual As Double)
+        Assert.InRange(actual, expected - 0.05, expected + 0.05)
+    End Sub
+
+    Private Function Distance(ByVal x As Double, ByVal y As Double) As Integer
+        Dim here() As Double = Twd97()
+        Return CInt(Math.Sqrt((here(0) - x) ^ 2 + (here(1) - y) ^ 2))
+    End Function
+
+    Private Function District() As String
+        Dim dir As String = Program.DataDir & "/LandMap/" & m_City & "/大安區/"
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+
+    Private Function DrawingLabels() As String()
+        Return Ui.Run(Function() Main.mapMain.m_Drawings.Values.SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray())
+    End Function
+
+    ''' <summary>Run in a child process that preloads the serial shim; the receiver stand-in is already sending.</summary>
+    Public Sub NmeaOnTheSerialPort()
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   Assert.Contains("/dev/ttyUSB9", gps.cbComPorts.Items.Cast(Of String))
+                   gps.RadioBtn_GPS.Checked = True
+                   gps.cbComPorts.SelectedItem = "/dev/ttyUSB9"
+                   gps.btGPSstart.PerformClick()
+                   Ui.WaitFor(Function() Main.GPSst.Text = "GPS定位成功!" And Main.VDOP.Text <> "" And Main.elevation.Text <> "" And Main.lbNorth.Text <> "", 60)
+                   Assert.Equal("20 時 35 分 19 秒", Main.UTCtime.Text)
+                   Assert.Equal("2026 年 12 月 15 日", Main.UTCdate.Text)
+                   Assert.Equal({"25.03", "121.5645"}, {Main.Lat.Text, Main.lon.Text})
+                   Assert.Equal({"3D", "2.50", "1.30", "2.10"}, {Main.fixedType.Text, Main.PDOP.Text, Main.HDOP.Text, Main.VDOP.Text})
+                   Assert.Equal("45.6公尺", Main.elevation.Text)
+                   Assert.Equal({"19 公里/小時", "84.4 度"}, {Main.lbSPH.Text, Main.lbNorth.Text})
+                   Assert.Contains("$GPRMC,123519,A,2501.8000,N", Main.TextBox1.Text)
+                   Assert.Equal({4S, 5S, 9S, 12S, 24S, 25S}, DirectCast(gps.GetType().GetField("_oldSatsID", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(gps), Short()).Take(6).ToArray())
+                   Assert.True(gps.btnGpsPointSave.Enabled)
+               End Sub)
+        Dim here() As Double = Twd97()
+        Near(306967.38, here(0))
+        Near(2769219.161, here(1))
+        Assert.True(Ui.Run(Function() Main.mapMain.m_Drawings.Values.Any(Function(d) d.Items.Count >= 9)))
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+        Ui.Run(Sub()
+                   Assert.Equal({"尚未啟動GPS!", "", "", "", ""}, {Main.GPSst.Text, Main.Lat.Text, Main.TWD97.Text, Main.TextBox1.Text, Main.lbSPH.Text})
+                   Assert.False(gps.SerialPort1.IsOpen)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheSerialReceiverFillsTheGpsTabAndMarksThePositionUntilClosed()
+        Dim sentences As String = Path.Combine(Folder, "fix.nmea")
+        File.WriteAllLines(sentences, {"$GPGGA,123519,2501.8000,N,12133.8700,E,1,08,0.9,45.6,M,17.0,M,,*47",
+                                       "$GPGSA,A,3,04,05,,09,12,,,24,,,,,2.50,1.30,2.10*39",
+                                       "$GPGSV,2,1,06,04,45,120,40,05,30,200,35,09,60,045,42,12,15,300,30*7A",
+                                       "$GPGSV,2,2,06,24,50,090,38,25,10,010,*4B",
+                                       "$GPRMC,123519,A,2501.8000,N,12133.8700,E,010.0,084.4,151226,003.1,W*6A", ""})
+        Dim here As String = Path.GetDirectoryName(GetType(Program).Assembly.Location)
+        Using receiver As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", """" & Path.Combine(here, "gps-receiver.sh") & """ """ & sentences & """") With {.UseShellExecute = False})
+            Try
+                Dim until As Date = Now.AddSeconds(20)
+                While Not File.Exists("/dev/ttyUSB9") And Now < until
+                    Threading.Thread.Sleep(100)
+                End While
+                Program.RunInChild(NameOf(GpsTests), NameOf(NmeaOnTheSerialPort), New Dictionary(Of String, String) From {{"LD_PRELOAD", Path.Combine(here, "libgarnevio_serial.so")}})
+            Finally
+                Diagnostics.Process.Start("pkill", "-f ""socat -u STDIN PTY,link=/dev/ttyUSB9""").WaitForExit()
+                receiver.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheLocationWatcherFillsTheGpsTabAndAPointIsSaved()
+        Dim positions As String = Path.Combine(Folder, "walk.txt")
+        File.WriteAllLines(positions, {"25.03,121.5645,12.5", "25.031,121.5655,13"})
+        Environment.SetEnvironmentVariable("GARNEVIO_LOCATION_FILE", positions)
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Try
+            Ui.Run(Sub()
+                       gps.RadioBtn_GNSS.Checked = True
+                       gps.cbGPSmode.SelectedItem = "精確1"
+                       gps.btGPSstart.PerformClick()
+                       Ui.WaitFor(Function() Main.Lat.Text = "25.031")
+                       Assert.Equal({"3D", "13 公尺", "2.5公尺(半徑)", "----公尺"}, {Main.fixedType.Text, Main.elevation.Text, Main.HDOP.Text, Main.VDOP.Text})
+                       Assert.Equal("Have location", Main.GPSst.Text)
+                       ' Course is handed the fixes' easting and northing: for this step, 100.5 m east and
+                       ' 111.2 m north, it gives 48.
+                       Assert.Equal("48 度", Main.lbNorth.Text)
+                       gps.btnGpsPointSave.PerformClick()
+                       gps.btnGpsPointSave.PerformClick()
+                   End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("GARNEVIO_LOCATION_FILE", Nothing)
+        End Try
+        Dim here() As Double = Twd97()
+        Near(307067.836, here(0))
+        Near(2769330.347, here(1))
+        Dim sf As New Shapefile
+        Assert.True(sf.Open(Program.DataDir & "/GPSTrack/GPSPoints.shp"))
+        Assert.Equal(2, sf.NumShapes)
+        Assert.Equal({"GPS0", "GPS1"}, {sf.CellValue(0, 0), sf.CellValue(0, 1)})
+        Assert.Equal(here(0), sf.Shape(1).Point(0).x, 2)
+        Assert.True(LayerNamed("GPSPoints") >= 0)
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub NavigatingToTwd97AndTwd67CoordinatesShowsTheDistance()
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.WhenShown(Of tsNumericKeypad.tsNumericKeypad)(Sub(k)
+                                                             For Each key As String In {"3", "0", "7", "0", "0", "1", "←", "0", "OK"}
+                                                                 DirectCast(k.Controls.Find(key, True).Single(), Button).PerformClick()
+                                                             Next
+                                                         End Sub)
+        Ui.Run(Sub()
+                   Main.sysType = "pad"
+                   gps.RBbyXY.Checked = True
+                   Mouse(gps.TBx, "OnMouseClick", MouseButtons.Left, 5, 5)
+                   gps.TBy.Text = "2769300"
+               End Sub)
+        Assert.Equal("307000", Ui.Run(Function() gps.TBx.Text))
+        Replay(gps, {25.03, 121.5645})
+        Dim d As Integer = Distance(307000, 2769300)
+        Assert.Equal("    設定導航至TWD97坐標 (307000,2769300), 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
+        Assert.Contains(" 導航目標點", DrawingLabels())
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+
+        gps = OpenGps()
+        Ui.Run(Sub()
+                   gps.RBbyXY.Checked = True
+                   gps.RBtwd67.Checked = True
+                   gps.TBx.Text = "306160"
+                   gps.TBy.Text = "2769500"
+               End Sub)
+        Replay(gps, {25.03, 121.5645})
+        d = Distance(306160 + 807.8 + 0.00001549 * 306160 + 0.000006521 * 2769500, 2769500 - 248.6 + 0.00001549 * 2769500 + 0.000006521 * 306160)
+        Assert.Equal("    設定導航至TWD67坐標 (306160,2769500), 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub NavigatingToALandNumberOfADistrictWithItsRoadMap()
+        Dim dir As String = District()
+        TestData.LandMap(dir & "A0001-學府段.shp")
+        Directory.CreateDirectory(dir & "OtherMap")
+        TestData.Polygons(dir & "OtherMap/大安區路網圖.shp", 250000, 2700200)
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   gps.cbCity.SelectedItem = m_City
+                   Assert.Equal({"大安區"}, gps.cbCountry.Items.Cast(Of String).ToArray())
+                   gps.cbCountry.SelectedItem = "大安區"
+                   Assert.Equal({"A0001-學府段"}, gps.cbSectionName.Items.Cast(Of String).ToArray())
+                   gps.cbSectionName.SelectedItem = "A0001-學府段"
+                   Assert.Equal({"1", "2", "3"}, gps.cbLandID.Items.Cast(Of String).ToArray())
+                   gps.cbLandID.SelectedItem = "2"
+                   gps.chkInsertRoadmap.Checked = True
+               End Sub)
+        Assert.Equal({m_City, "大安區"}, File.ReadAllLines(Program.DataDir & "/GPSTrack/AutoPlugIn.last"))
+        Dim section As Integer = LayerNamed("A0001-學府段")
+        Assert.Equal(2, Ui.Run(Function() Main.Legend1.Layers.GroupOf(section)))
+        Replay(gps, {24.4065, 121.0005})
+        Dim d As Integer = Distance(250150, 2700050)
+        Assert.Equal("    設定導航至   臺北市大安區學府段  地號 : 2 , 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
+        Assert.True(LayerNamed("大安區路網圖") >= 0)
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub NavigatingToAValueOfAFieldOfAReferenceLayer()
+        Ui.WhenFileDialog(TestData.Points(Path.Combine(Folder, "wells.shp"), {250100, 2700100}, {250300, 2700300}))
+        Ui.Run(Sub() Main.IconAddSHP.PerformClick())
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   Assert.True(gps.RBbyField.Enabled)
+                   gps.RBbyField.Checked = True
+                   Assert.Equal({"wells"}, gps.cbSelectLayer.Items.Cast(Of String).ToArray())
+                   gps.cbSelectLayer.SelectedIndex = 0
+                   Assert.Equal({"w0", "w1"}, gps.cbSelectID.Items.Cast(Of String).ToArray())
+                   gps.cbSelectID.SelectedIndex = 1
+               End Sub)
+        Replay(gps, {24.4065, 121.0005})
+        Dim d As Integer = Distance(250300, 2700300)
+        Assert.Equal("    設定導航至   w1 , 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub NavigatingToAFoundPointOfTheSurveyPlan()
+        Dim plan As New Shapefile
+        plan.CreateNew(Program.DataDir & "/GPSTrack/Layers/勘察計畫.shp", ShpfileType.SHP_POINT)
+        For Each name As String In {"編號", "X坐標", "Y坐標", "勘查地號"}
+            plan.EditInsertField(New Field With {.Name = name, .Type = FieldType.STRING_FIELD, .Width = 40}, plan.NumFields)
+        Next
+        Dim shp As New Shape
+        shp.Create(ShpfileType.SHP_POINT)
+        shp.InsertPoint(New MapWinGIS.Point With {.x = 250120, .y = 2700080}, 0)
+        plan.EditInsertShape(shp, 0)
+        For Each cell In {"F1", "250120", "2700080", "臺北市/大安區/學府段-12/3"}.Select(Function(v, i) New With {v, i})
+            plan.EditCellValue(cell.i, 0, cell.v)
+        Next
+        plan.StopEditingShapes(True, True)
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   Assert.True(gps.RBbyFoundPt.Enabled)
+                   gps.RBbyFoundPt.Checked = True
+                   Assert.Equal({"F1"}, gps.cbSelectID.Items.Cast(Of String).ToArray())
+                   Assert.Equal("臺北市大安區" & vbCrLf & "123地號", gps.Label12.Text)
+               End Sub)
+        Assert.True(LayerNamed("勘察計畫") >= 0)
+        Replay(gps, {24.4065, 121.0005})
+        Dim d As Integer = Distance(250120, 2700080)
+        Assert.Equal("    設定導航至   F1 , 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub LandMapsAndAirPhotosUnderThePositionAreInsertedFromIndexesMadeWhenMissing()
+        Dim dir As String = District()
+        TestData.LandMap(dir & "A0001-學府段.shp")
+        TestData.LandMap(dir & "A0002-龍泉段.shp", west:=252000)
+        Directory.CreateDirectory(dir & "AirPhoto")
+        Using bmp As New Bitmap(30, 10)
+            bmp.Save(dir & "AirPhoto/north.ECW", Imaging.ImageFormat.Png)
+            bmp.Save(dir & "AirPhoto/far.ECW", Imaging.ImageFormat.Png)
+        End Using
+        File.WriteAllLines(dir & "AirPhoto/north.eww", {"10", "0", "0", "-10", "250005", "2700095"})
+        File.WriteAllLines(dir & "AirPhoto/far.eww", {"10", "0", "0", "-10", "260005", "2700095"})
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   gps.chkAutoInsertMaps.Checked = True
+                   gps.chkAutoPlugInAirPhoto.Checked = True
+                   gps.cbCity.SelectedItem = m_City
+                   gps.cbCountry.SelectedItem = "大安區"
+               End Sub)
+        Assert.Contains("地段索引建立完成: 地段範圍索引檔建立完成!", Ui.Messages)
+        Assert.Equal({"/LandMap/" & m_City & "/大安區/A0001-學府段.shp,250000,2700000,250300,2700100", "/LandMap/" & m_City & "/大安區/A0002-龍泉段.shp,252000,2700000,252300,2700100"},
+                     File.ReadAllLines(dir & "LandMapIndex.lmi").Where(Function(l) l <> "").OrderBy(Function(l) l).ToArray())
+        Assert.Contains("/LandMap/" & m_City & "/大安區/AirPhoto/north.ECW,250005,2700005,250305,2700105", File.ReadAllLines(dir & "AirPhoto/EcwIndex.idx"))
+        Replay(gps, {24.4065, 121.0005})
+        Assert.True(LayerNamed("A0001-學府段") >= 0)
+        Assert.Equal(-1, LayerNamed("A0002-龍泉段"))
+        Dim photo As Integer = LayerNamed("north")
+        Assert.IsType(Of MapWinGIS.Image)(Ui.Run(Function() Main.mapMain.GetObject(photo)))
+        Assert.Equal(-1, LayerNamed("far"))
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub TheTrackIsRecordedAndDrawn()
+        Dim before() As String = Directory.GetFiles(Program.DataDir & "/GPSTrack", "*.trk")
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   gps.chkGPSTrack.Checked = True
+                   gps.chkShowTrack.Checked = True
+               End Sub)
+        Replay(gps, {25.03, 121.5645}, {25.031, 121.5655}, {25.032, 121.5665})
+        Dim drawn As Integer = Ui.Run(Function() Main.mapMain.m_Drawings.Values.Where(Function(d) d.Items.Count = 1).Count())
+        Ui.Run(Sub() gps.btGPSclose.PerformClick())
+        Dim track As String = Directory.GetFiles(Program.DataDir & "/GPSTrack", "*.trk").Except(before).Single()
+        m_Made.Add(track)
+        Dim lines() As String = File.ReadAllLines(track).Where(Function(l) l <> "").ToArray()
+        Assert.Equal({"1", "2", "3"}, lines.Select(Function(l) l.Split(","c)(0)).ToArray())
+        Near(2769219.161, CDbl(lines(0).Split(","c)(1)))
+        Near(306967.38, CDbl(lines(0).Split(","c)(2)))
+        Assert.Equal(2, drawn)
+    End Sub
+
+    <Fact>
+    Public Sub TheBaudRatePortModeTrackChoiceAndDistrictAreKeptForTheNextStart()
+        District()
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Ui.Run(Sub()
+                   gps.cbBaudRate.SelectedItem = "9600"
+                   gps.cbCity.SelectedItem = m_City
+                   gps.cbCountry.SelectedItem = "大安區"
+                   gps.RadioBtn_GNSS.Checked = True
+                   gps.cbGPSmode.SelectedItem = "精確2"
+                   gps.chkGPSTrack.Checked = True
+                   gps.btGPSstart.PerformClick()
+                   gps.btGPSclose.PerformClick()
+               End Sub)
+        Assert.Equal("9600", File.ReadAllLines(Program.DataDir & "/GPSTrack/Baud_Rate.dat")(0).Trim())
+        Assert.Equal({"", "GNSS", "精確2", "GpsTrack_Saved"}, File.ReadAllLines(Program.DataDir & "/GPSTrack/GpsInfo.ini"))
+        m_Made.AddRange(Directory.GetFiles(Program.DataDir & "/GPSTrack", "*.trk").Where(Function(f) File.GetLastWriteTime(f) > Now.AddMinutes(-1)))
+        gps = OpenGps()
+        Ui.Run(Sub()
+                   Assert.Equal("9600", gps.cbBaudRate.SelectedItem)
+                   Assert.True(gps.RadioBtn_GNSS.Checked)
+                   Assert.Equal("精確2", gps.cbGPSmode.SelectedItem)
+                   Assert.True(gps.chkGPSTrack.Checked)
+                   Assert.Equal({m_City, "大安區"}, {gps.cbCity.Text, gps.cbCountry.Text})
+                   gps.Close()
+               End Sub)
+    End Sub
+
+End Class
