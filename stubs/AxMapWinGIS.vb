@@ -585,10 +585,6 @@ Namespace AxMapWinGIS
             ZoomToBox(MapWinGIS.Extents.Union(LayerList.Keys.Select(AddressOf LayerExtents)))
         End Sub
 
-        Public Sub ZoomToMaxVisibleExtents()
-            ZoomToBox(MapWinGIS.Extents.Union(LayerList.Keys.Where(Function(h) LayerVisible(h)).Select(AddressOf LayerExtents)))
-        End Sub
-
         Public Sub ZoomToLayer(ByVal LayerHandle As Integer)
             ZoomToBox(LayerExtents(LayerHandle))
         End Sub
