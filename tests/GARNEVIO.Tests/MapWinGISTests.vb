@@ -14,15 +14,6 @@ Public Class MapWinGISTests
         Directory.Delete(m_Dir, True)
     End Sub
 
-    Private Shared Function Square(ByVal x As Double, ByVal y As Double, ByVal size As Double) As Shape
-        Dim shp As New Shape
-        shp.Create(ShpfileType.SHP_POLYGON)
-        For Each c As Double() In {New Double() {x, y}, New Double() {x, y + size}, New Double() {x + size, y + size}, New Double() {x + size, y}, New Double() {x, y}}
-            shp.InsertPoint(New MapWinGIS.Point With {.x = c(0), .y = c(1)}, shp.numPoints)
-        Next
-        Return shp
-    End Function
-
     Private Function NewParcels() As Shapefile
         Dim sf As New Shapefile
         sf.CreateNew(Path.Combine(m_Dir, "parcels.shp"), ShpfileType.SHP_POLYGON)
@@ -31,7 +22,7 @@ Public Class MapWinGISTests
         sf.EditInsertField(New Field With {.Name = "年度", .Type = FieldType.INTEGER_FIELD, .Width = 5}, 2)
         For i As Integer = 0 To 1
             Dim index As Integer = i
-            sf.EditInsertShape(Square(1000 + i * 100, 2000, 50), index)
+            sf.EditInsertShape(TestData.Square(1000 + i * 100, 2000, 50), index)
             sf.EditCellValue(0, index, "臺北市大安" & i)
             sf.EditCellValue(1, index, 2500.25 + i)
             sf.EditCellValue(2, index, 2024 + i)
@@ -71,7 +62,7 @@ Public Class MapWinGISTests
 
     <Fact>
     Public Sub AreaOfARingIsItsSurface()
-        Assert.Equal(2500.0, New Utils().Area(Square(0, 0, 50)), 6)
+        Assert.Equal(2500.0, New Utils().Area(TestData.Square(0, 0, 50)), 6)
         Dim triangle As New Shape
         triangle.Create(ShpfileType.SHP_POLYGON)
         For Each c As Double() In {New Double() {0, 0}, New Double() {4, 0}, New Double() {0, 3}, New Double() {0, 0}}
