@@ -273,7 +273,7 @@ Namespace AxMapWinGIS
 
         Private Const ZoomPercent As Double = 0.3
         Private ReadOnly m_DrawOrder As New List(Of Integer)
-        Friend ReadOnly m_Drawings As New Dictionary(Of Integer, DrawingList)
+        Private ReadOnly m_Drawings As New Dictionary(Of Integer, DrawingList)
         Private m_CurrentDrawing As Integer = -1
         Private m_Extents As New MapWinGIS.Extents
         Private ReadOnly m_History As New Stack(Of MapWinGIS.Extents)
@@ -620,11 +620,6 @@ Namespace AxMapWinGIS
         Public Sub PixelToProj(ByVal pixelX As Double, ByVal pixelY As Double, ByRef projX As Double, ByRef projY As Double)
             projX = m_Extents.xMin + pixelX * (m_Extents.xMax - m_Extents.xMin) / Math.Max(1, ClientSize.Width)
             projY = m_Extents.yMax - pixelY * (m_Extents.yMax - m_Extents.yMin) / Math.Max(1, ClientSize.Height)
-        End Sub
-
-        Public Sub ProjToPixel(ByVal projX As Double, ByVal projY As Double, ByRef pixelX As Double, ByRef pixelY As Double)
-            pixelX = (projX - m_Extents.xMin) * Math.Max(1, ClientSize.Width) / (m_Extents.xMax - m_Extents.xMin)
-            pixelY = (m_Extents.yMax - projY) * Math.Max(1, ClientSize.Height) / (m_Extents.yMax - m_Extents.yMin)
         End Sub
 #End Region
 

@@ -2,8 +2,9 @@
 # Stand-in for a GPS receiver on a serial port, a device this machine lacks. socat makes a
 # pseudo-terminal and links it as /dev/ttyUSB9, where Mono's SerialPort finds ports; this script
 # feeds it the NMEA sentences of a file, one block a second (blocks are separated by blank lines),
-# and starts again at the end. Mono opens the port when the program runs with
-# LD_PRELOAD=<...>/libgarnevio_serial.so (serialshim.c).
+# and starts again at the end. The script becomes socat, so a kill of its process id ends it.
+# Mono opens the port when the program runs with LD_PRELOAD=<...>/libgarnevio_serial.so
+# (serialshim.c).
 # Usage: gps-receiver.sh sentences.nmea [device]
 set -euo pipefail
 sentences=$1
@@ -18,4 +19,4 @@ feed() {
     done
 }
 
-feed | socat -u STDIN PTY,link="$device",raw,echo=0,mode=666
+exec socat -u STDIN PTY,link="$device",raw,echo=0,mode=666 < <(feed)

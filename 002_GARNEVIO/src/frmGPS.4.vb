@@ -279,6 +279,8 @@ Partial Public Class frmGPS
             End If
 
         Next
+        gr1.Dispose()
+        gr2.Dispose()
         Application.DoEvents()
     End Sub
 

@@ -95,12 +95,11 @@ Public Class CadastralImportTests
                                        Survey.ReferenceRow("ZA0022", m_City, "大安區", "二", 2, 10.5, -20.25),
                                        Survey.ReferenceRow("ZA0023", m_City, "大安區", "三", 3),
                                        Survey.ReferenceRow("ZA0026", m_City, "大安區", "六", 6)}, files)
-        ' Modes 1 and 3 take TWD67 to TWD97; the new x enters the new y.
-        Dim x67 As Double = 250000 + 807.8 + 0.00001549 * 250000 + 0.000006521 * 2700000
-        Dim y67 As Double = 2700000 - 248.6 + 0.00001549 * 2700000 + 0.000006521 * x67
+        ' Modes 1 and 3 take TWD67 to TWD97, the new x entering the new y: (250000, 2700000)
+        ' becomes (250829.2792, 2699794.8587).
         For Each name As String In {"ZA0021-一段", "ZA0023-三段"}
             Dim sf As Shapefile = Opened(outDir & name & ".shp")
-            Assert.Contains(Vertices(sf.Shape(0)), Function(p) p(0) = Math.Round(x67, 3) And p(1) = Math.Round(y67, 3))
+            Assert.Contains(Vertices(sf.Shape(0)), Function(p) p(0) = 250829.279 And p(1) = 2699794.859)
         Next
         Assert.Contains(Vertices(Opened(outDir & "ZA0022-二段.shp").Shape(0)), Function(p) p(0) = 250010.5 And p(1) = 2699979.75)
         Assert.Equal("250160.5,2700029.75,0,2-1", File.ReadAllLines(outDir & "ZA0022-二段.lbt")(1))

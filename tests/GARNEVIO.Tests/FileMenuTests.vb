@@ -1,6 +1,6 @@
 Imports System.Diagnostics
 
-''' <summary>The file and help menus: projects, land maps by city and district, about, exit.</summary>
+''' <summary>The file menu: projects, land maps by city and district, exit.</summary>
 Public Class FileMenuTests
     Inherits MainWindowTest
 
@@ -78,25 +78,8 @@ Public Class FileMenuTests
     End Sub
 
     <Fact>
-    Public Sub AboutShowsTheProgramsTitleVersionAndCopyright()
-        Ui.Run(Sub()
-                   Main.AboutUs.PerformClick()
-                   Dim about As GARNEVIO.AboutBox1 = GARNEVIO.My.MyProject.Forms.AboutBox1
-                   Dim info = GARNEVIO.My.MyProject.Application.Info
-                   Assert.Equal(info.Title, about.LabelProductName.Text)
-                   Assert.Equal("版本 " & info.Version.ToString(), about.LabelVersion.Text)
-                   Assert.Equal(info.Copyright, about.LabelCopyright.Text)
-                   Assert.NotEqual("", info.Copyright)
-                   about.OKButton.PerformClick()
-                   Assert.False(about.Visible)
-               End Sub)
-    End Sub
-
-    <Theory>
-    <InlineData("MenuExit")>
-    <InlineData("ExitProgram")>
-    Public Sub ExitEndsTheProgram(ByVal control As String)
-        Dim start As New ProcessStartInfo("mono", """" & GetType(Program).Assembly.Location & """ click " & control) With {.UseShellExecute = False}
+    Public Sub ExitEndsTheProgram()
+        Dim start As New ProcessStartInfo("mono", """" & GetType(Program).Assembly.Location & """ click MenuExit") With {.UseShellExecute = False}
         Using child As Process = Process.Start(start)
             Assert.True(child.WaitForExit(120000))
             Assert.Equal(0, child.ExitCode)

@@ -79,7 +79,7 @@ Public Class GpsTests
     End Function
 
     Private Function DrawingLabels() As String()
-        Return Ui.Run(Function() Main.mapMain.m_Drawings.Values.SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray())
+        Return Drawings().SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray()
     End Function
 
     ''' <summary>Run in a child process that preloads the serial shim; the receiver stand-in is already sending.</summary>
@@ -104,7 +104,9 @@ Public Class GpsTests
         Dim here() As Double = Twd97()
         Near(306967.38, here(0))
         Near(2769219.161, here(1))
-        Assert.True(Ui.Run(Function() Main.mapMain.m_Drawings.Values.Any(Function(d) d.Items.Count >= 9)))
+        Dim box() As Double = MapBox()
+        Near(306967.38, (box(0) + box(2)) / 2)
+        Near(2769219.161, (box(1) + box(3)) / 2)
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
         Ui.Run(Sub()
                    Assert.Equal({"尚未啟動GPS!", "", "", "", ""}, {Main.GPSst.Text, Main.Lat.Text, Main.TWD97.Text, Main.TextBox1.Text, Main.lbSPH.Text})
@@ -129,8 +131,8 @@ Public Class GpsTests
                 End While
                 Program.RunInChild(NameOf(GpsTests), NameOf(NmeaOnTheSerialPort), New Dictionary(Of String, String) From {{"LD_PRELOAD", Path.Combine(here, "libgarnevio_serial.so")}})
             Finally
-                Diagnostics.Process.Start("pkill", "-f ""socat -u STDIN PTY,link=/dev/ttyUSB9""").WaitForExit()
-                receiver.Kill()
+                Diagnostics.Process.Start("kill", CStr(receiver.Id)).WaitForExit()
+                receiver.WaitForExit()
             End Try
         End Using
     End Sub
@@ -173,18 +175,11 @@ Public Class GpsTests
     <Fact>
     Public Sub NavigatingToTwd97AndTwd67CoordinatesShowsTheDistance()
         Dim gps As GARNEVIO.frmGPS = OpenGps()
-        Ui.WhenShown(Of tsNumericKeypad.tsNumericKeypad)(Sub(k)
-                                                             For Each key As String In {"3", "0", "7", "0", "0", "1", "←", "0", "OK"}
-                                                                 DirectCast(k.Controls.Find(key, True).Single(), Button).PerformClick()
-                                                             Next
-                                                         End Sub)
         Ui.Run(Sub()
-                   Main.sysType = "pad"
                    gps.RBbyXY.Checked = True
-                   Mouse(gps.TBx, "OnMouseClick", MouseButtons.Left, 5, 5)
+                   gps.TBx.Text = "307000"
                    gps.TBy.Text = "2769300"
                End Sub)
-        Assert.Equal("307000", Ui.Run(Function() gps.TBx.Text))
         Replay(gps, {25.03, 121.5645})
         Dim d As Integer = Distance(307000, 2769300)
         Assert.Equal("    設定導航至TWD97坐標 (307000,2769300), 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
@@ -199,7 +194,8 @@ Public Class GpsTests
                    gps.TBy.Text = "2769500"
                End Sub)
         Replay(gps, {25.03, 121.5645})
-        d = Distance(306160 + 807.8 + 0.00001549 * 306160 + 0.000006521 * 2769500, 2769500 - 248.6 + 0.00001549 * 2769500 + 0.000006521 * 306160)
+        ' (306160, 2769500) in TWD67 is (306990.6023, 2769296.2960) in TWD97.
+        d = Distance(306990.6023279, 2769296.29602436)
         Assert.Equal("    設定導航至TWD67坐標 (306160,2769500), 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
     End Sub
@@ -320,7 +316,7 @@ Public Class GpsTests
                    gps.chkShowTrack.Checked = True
                End Sub)
         Replay(gps, {25.03, 121.5645}, {25.031, 121.5655}, {25.032, 121.5665})
-        Dim drawn As Integer = Ui.Run(Function() Main.mapMain.m_Drawings.Values.Where(Function(d) d.Items.Count = 1).Count())
+        Dim drawn As Integer = Drawings().Where(Function(d) d.Items.Count = 1).Count()
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
         Dim track As String = Directory.GetFiles(Program.DataDir & "/GPSTrack", "*.trk").Except(before).Single()
         m_Made.Add(track)

@@ -33,18 +33,11 @@ Public Class ImportMenuTests
                End Sub)
         Dim box() As Double = MapBox()
         Assert.True(box(0) <= 250000 And box(2) >= 250200 And box(1) <= 2700000 And box(3) >= 2700100)
-        Dim inside, outside As Color
-        Ui.Run(Sub()
-                   Main.mapMain.ZoomOut(0.5)
-                   Dim shot As Bitmap = Main.mapMain.SnapShot(Main.mapMain.Extents).Picture
-                   Dim px, py As Double
-                   Main.mapMain.ProjToPixel(250190, 2700010, px, py)
-                   inside = shot.GetPixel(CInt(px), CInt(py))
-                   Main.mapMain.ProjToPixel(250210, 2700010, px, py)
-                   outside = shot.GetPixel(CInt(px), CInt(py))
-               End Sub)
-        Assert.Equal(Color.Red.ToArgb(), inside.ToArgb())
-        Assert.NotEqual(Color.Red.ToArgb(), outside.ToArgb())
+        Ui.Run(Sub() Main.mapMain.ZoomOut(0.5))
+        Dim inside As Drawing.Point = PixelOf(250190, 2700010), outside As Drawing.Point = PixelOf(250210, 2700010)
+        Dim shot As Bitmap = Ui.Run(Function() Main.mapMain.SnapShot(Main.mapMain.Extents).Picture)
+        Assert.Equal(Color.Red.ToArgb(), shot.GetPixel(inside.X, inside.Y).ToArgb())
+        Assert.NotEqual(Color.Red.ToArgb(), shot.GetPixel(outside.X, outside.Y).ToArgb())
 
         Dim project As String = Path.Combine(Folder, "photos.prj")
         File.WriteAllLines(project, {"1", "<Group Name 0 1>航照圖", "1  0," & Path.Combine(Folder, "gone.tif")})

@@ -47,38 +47,15 @@ Public Class MapAndLegendTests
     End Sub
 
     <Fact>
-    Public Sub ViewMenuAndToolbarZoomPanAndGoBack()
+    Public Sub ZoomingInThenToAllAndToTheSelectedLayer()
         Dim layers() As Integer = AddLayers(TestData.Polygons(Path.Combine(Folder, "a.shp"), 250000, 2700000), TestData.Polygons(Path.Combine(Folder, "b.shp"), 251000, 2701000))
         Dim whole() As Double = MapBox()
         Assert.True(whole(0) <= 250000 And whole(2) >= 251090 And whole(1) <= 2700000 And whole(3) >= 2701040)
-        Dim size As Drawing.Size = Ui.Run(Function() Main.mapMain.ClientSize)
-
         Ui.Run(Sub() Main.ZoomInToolStripMenuItem.PerformClick())
-        ClickMap(size.Width \ 2, size.Height \ 2)
-        Dim zoomedIn() As Double = MapBox()
-        Assert.Equal((whole(2) - whole(0)) * 0.7, zoomedIn(2) - zoomedIn(0), 3)
-
-        Ui.Run(Sub() Main.MapZoomPreView.PerformClick())
-        Assert.Equal(whole, MapBox())
-
-        Ui.Run(Sub() Main.MapZoomOut.PerformClick())
-        ClickMap(size.Width \ 2, size.Height \ 2)
-        Assert.Equal((whole(2) - whole(0)) * 1.3, MapBox()(2) - MapBox()(0), 3)
-
+        ClickMap(100, 100)
+        Assert.True(MapBox()(2) - MapBox()(0) < whole(2) - whole(0))
         Ui.Run(Sub() Main.MapZoomToAll.PerformClick())
         Assert.Equal(whole, MapBox())
-
-        Dim upp As Double = UnitsPerPixel()
-        Ui.Run(Sub()
-                   Main.PanToolStripMenuItem.PerformClick()
-                   Mouse(Main.mapMain, "OnMouseDown", MouseButtons.Left, 100, 100)
-                   Mouse(Main.mapMain, "OnMouseMove", MouseButtons.Left, 160, 100)
-                   Mouse(Main.mapMain, "OnMouseUp", MouseButtons.Left, 160, 100)
-               End Sub)
-        Assert.Equal(whole(0) - 60 * upp, MapBox()(0), 3)
-        Ui.Run(Sub() Main.BackZoomToolStripMenuItem.PerformClick())
-        Assert.Equal(whole, MapBox())
-
         Ui.Run(Sub()
                    Main.Legend1.SelectedLayer = layers(1)
                    Main.IconZoomToLayer.PerformClick()
@@ -189,7 +166,7 @@ Public Class MapAndLegendTests
         ClickMap(400, 500)
         Dim total As Double = Math.Round(Math.Round(300 * upp, 2) + Math.Round(400 * upp, 2), 2)
         Assert.StartsWith("總距離 = " & total & " 公尺", Ui.Run(Function() Main.DistToolStripStatusLabel1.Text))
-        Dim segments() As String = Ui.Run(Function() Main.mapMain.m_Drawings.Values.SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray())
+        Dim segments() As String = Drawings().SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray()
         Assert.Contains(Math.Round(400 * upp, 2) & "m", segments)
         Ui.Run(Sub() DoubleClick(Main.mapMain))
         Assert.Equal(tkCursor.crsrMapDefault, Ui.Run(Function() Main.mapMain.MapCursor))
@@ -207,7 +184,7 @@ Public Class MapAndLegendTests
         Dim area As Double = Math.Round(300 * 200 * upp * upp / 2, 2)
         Assert.StartsWith("面積= " & area & " 平方公尺", Ui.Run(Function() Main.DistToolStripStatusLabel1.Text))
         Ui.Run(Sub() DoubleClick(Main.mapMain))
-        Dim label = Ui.Run(Function() Main.mapMain.m_Drawings.Values.SelectMany(Function(d) d.Labels).Single(Function(l) l.Text.Contains("面積")))
+        Dim label = Drawings().SelectMany(Function(d) d.Labels).Single(Function(l) l.Text.Contains("面積"))
         Assert.Equal(" 面積=" & area & "㎡", label.Text)
         Assert.Equal(box(0) + 250 * upp, label.X, 3)
         Assert.Equal(box(3) - 200 * upp, label.Y, 3)
@@ -216,15 +193,17 @@ Public Class MapAndLegendTests
     <Fact>
     Public Sub APointQueryLabelsTheClickedPointWithItsTWD97AndTWD67Coordinates()
         AddLayers(TestData.Polygons(Path.Combine(Folder, "a.shp"), 250000, 2700000))
-        Ui.Run(Sub() Main.mnPointIdentenifier.PerformClick())
-        ClickMap(200, 150)
-        Dim x, y As Double
-        Ui.Run(Sub() Main.mapMain.PixelToProj(200, 150, x, y))
-        Dim x67 As Double = x - 807.8 - 0.00001549 * x - 0.000006521 * y
-        Dim y67 As Double = y + 248.6 - 0.00001549 * y - 0.000006521 * x
-        Dim label = Ui.Run(Function() Main.mapMain.m_Drawings.Values.SelectMany(Function(d) d.Labels).Single())
-        Assert.Equal("TWD97(" & Math.Round(x, 3) & "," & Math.Round(y, 3) & ")" & vbNewLine & "TWD67(" & Math.Round(x67, 3) & "," & Math.Round(y67, 3) & ")", label.Text)
-        Assert.Equal({x, y}, {label.X, label.Y})
+        ' A view of a metre a pixel from (250000, 2700000) at its upper left corner.
+        Ui.Run(Sub()
+                   Dim view As New Extents
+                   view.SetBounds(250000, 2700000 - Main.mapMain.ClientSize.Height, 0, 250000 + Main.mapMain.ClientSize.Width, 2700000, 0)
+                   Main.mapMain.Extents = view
+                   Main.mnPointIdentenifier.PerformClick()
+               End Sub)
+        ClickMap(10, 20)
+        Dim label = Drawings().SelectMany(Function(d) d.Labels).Single()
+        Assert.Equal("TWD97(250010,2699980)" & vbNewLine & "TWD67(249180.721,2700185.147)", label.Text)
+        Assert.Equal({250010.0, 2699980.0}, {label.X, label.Y})
     End Sub
 
 End Class

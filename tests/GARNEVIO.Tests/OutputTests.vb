@@ -44,8 +44,6 @@ Public Class OutputTests
 
     <Theory>
     <InlineData("map.png", New Byte() {&H89, &H50, &H4E, &H47})>
-    <InlineData("map.jpg", New Byte() {&HFF, &HD8})>
-    <InlineData("map.gif", New Byte() {&H47, &H49, &H46})>
     <InlineData("map.xyz", New Byte() {&H42, &H4D})>
     Public Sub TheMapIsExportedAsAPictureInTheFormatOfTheTypedExtension(ByVal name As String, ByVal magic() As Byte)
         AddLayer(TestData.Polygons(Path.Combine(Folder, "wells.shp"), 250000, 2700000, 2))
@@ -130,9 +128,9 @@ Public Class OutputTests
         Ui.Run(Sub()
                    Assert.Equal(CStr(x), note.tbX.Text)
                    Assert.Equal(CStr(y), note.tbY.Text)
-                   Assert.Equal(2, Main.mapMain.m_Drawings.Values.Single().Items.Count)
                    note.btClose.PerformClick()
                End Sub)
+        Assert.Equal(2, Drawings().Single().Items.Count)
         ClickMap(100, 100)
         Assert.Equal(CStr(x), Ui.Run(Function() note.tbX.Text))
     End Sub

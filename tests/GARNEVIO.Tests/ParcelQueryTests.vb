@@ -16,12 +16,6 @@ Public Class ParcelQueryTests
         Return Ui.Run(Function() DirectCast(Main.DGVidentifierInfo.DataSource, DataTable).Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r(0)), Function(r) CStr(r(1))))
     End Function
 
-    Private Function PixelOf(ByVal x As Double, ByVal y As Double) As Drawing.Point
-        Dim px, py As Double
-        Ui.Run(Sub() Main.mapMain.ProjToPixel(x, y, px, py))
-        Return New Drawing.Point(CInt(px), CInt(py))
-    End Function
-
     Private Function LineColor(ByVal layer As Integer, ByVal shape As Integer) As Color
         Return Ui.Run(Function() CType(Main.mapMain.ShapeLineColor(layer, shape), Color))
     End Function
@@ -63,7 +57,8 @@ Public Class ParcelQueryTests
         Assert.Equal("2", Results()("地號"))
         Assert.Equal(Color.FromArgb(255, 10, 10).ToArgb(), LineColor(lm, 1).ToArgb())
         Dim box() As Double = MapBox()
-        Assert.True(box(0) >= 250100 - 1 And box(2) <= 250200 + 1 Or box(1) >= 2700000 - 1 And box(3) <= 2700100 + 1)
+        Assert.Equal(250150, (box(0) + box(2)) / 2, 3)
+        Assert.Equal(2700050, (box(1) + box(3)) / 2, 3)
         Assert.Equal({"注意!: 您尚未選擇或輸入欲查詢的地號!" & vbLf & "請重新輸入!"}, Ui.Messages.ToArray())
     End Sub
 

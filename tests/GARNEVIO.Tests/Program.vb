@@ -4,6 +4,8 @@ Imports System.Reflection
 Public NotInheritable Class Program
     Public Const DataDir As String = "/RenvaRia"
 
+    Private Declare Sub EndAtOnce Lib "libc" Alias "_exit" (ByVal status As Integer)
+
     ''' <summary>
     ''' Run as "GARNEVIO.Tests.exe click ControlName": starts the main window and clicks that menu
     ''' item or toolbar button, for a job that ends the process; returns 3 if the process goes on.
@@ -17,15 +19,18 @@ Public NotInheritable Class Program
             Return 3
         ElseIf args.Length = 3 AndAlso args(0) = "run" Then
             Dim test As Object = Activator.CreateInstance(GetType(Program).Assembly.GetType("GARNEVIO.Tests." & args(1)))
+            Dim result As Integer = 0
             Try
                 test.GetType().GetMethod(args(2)).Invoke(test, Nothing)
-                Return 0
             Catch ex As TargetInvocationException
                 Console.Error.WriteLine(ex.InnerException)
-                Return 1
+                result = 1
             Finally
                 DirectCast(test, IDisposable).Dispose()
             End Try
+            ' Ends at once with the result: Mono's own shutdown would abort the forms' thread in the
+            ' middle of a paint and finalize its windows, and either can fail after the test is done.
+            EndAtOnce(result)
         End If
         Return 2
     End Function

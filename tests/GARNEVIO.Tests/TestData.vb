@@ -46,6 +46,18 @@ Public MustInherit Class MainWindowTest
                       End Function)
     End Function
 
+    ''' <summary>The pixel of a map point in the map's present view.</summary>
+    Protected Function PixelOf(ByVal x As Double, ByVal y As Double) As Drawing.Point
+        Dim box() As Double = MapBox()
+        Dim size As Drawing.Size = Ui.Run(Function() Main.mapMain.ClientSize)
+        Return New Drawing.Point(CInt((x - box(0)) / (box(2) - box(0)) * size.Width), CInt((box(3) - y) / (box(3) - box(1)) * size.Height))
+    End Function
+
+    ''' <summary>The drawing lists that the map paints over its layers, as the program has made them.</summary>
+    Friend Function Drawings() As AxMapWinGIS.DrawingList()
+        Return Ui.Run(Function() Ui.Field(Of Dictionary(Of Integer, AxMapWinGIS.DrawingList))(Main.mapMain, "m_Drawings").Values.ToArray())
+    End Function
+
     ''' <summary>The handle of the layer of this name, or -1.</summary>
     Protected Function LayerNamed(ByVal name As String) As Integer
         Return Ui.Run(Function() Enumerable.Range(0, 100).Where(Function(h) Main.mapMain.LayerName(h) = name).DefaultIfEmpty(-1).First())

@@ -11,6 +11,7 @@ Imports System.Threading
 Public NotInheritable Class Ui
     Private Shared ReadOnly m_Ready As New ManualResetEvent(False)
     Private Shared m_Invoker As Control
+    Private Shared m_Thread As Thread
     Private Shared m_Watch As Threading.Timer
     Private Shared m_Posted As Integer
     Private Shared ReadOnly m_Handlers As New List(Of Func(Of Form, Boolean))
@@ -19,12 +20,20 @@ Public NotInheritable Class Ui
     ''' <summary>The caption and text of each message box shown, in order.</summary>
     Public Shared ReadOnly Messages As New List(Of String)
 
+    ''' <summary>
+    ''' The X server resets when its last client leaves, and a program that connects meanwhile
+    ''' cannot open the display; Mono's forms connect, leave and connect again as they start. The
+    ''' tests keep a connection of their own for the whole run.
+    ''' </summary>
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (ByVal name As IntPtr) As IntPtr
+
     Private Shared Sub EnsureStarted()
         SyncLock m_Ready
             If m_Invoker IsNot Nothing Then Return
-            Dim thread As New Thread(AddressOf MessageLoop) With {.IsBackground = True}
-            thread.SetApartmentState(ApartmentState.STA)
-            thread.Start()
+            XOpenDisplay(IntPtr.Zero)
+            m_Thread = New Thread(AddressOf MessageLoop) With {.IsBackground = True}
+            m_Thread.SetApartmentState(ApartmentState.STA)
+            m_Thread.Start()
             m_Ready.WaitOne()
         End SyncLock
     End Sub
@@ -54,6 +63,7 @@ Public NotInheritable Class Ui
     ''' <summary>Runs the action on the forms' thread and hands back what it throws.</summary>
     Public Shared Sub Run(ByVal action As Action)
         EnsureStarted()
+        If Not m_Thread.IsAlive Then Throw New InvalidOperationException("the forms' thread has ended")
         Dim failure As Exception = Nothing
         Dim done As IAsyncResult = m_Invoker.BeginInvoke(Sub()
                                                              Try
@@ -63,7 +73,7 @@ Public NotInheritable Class Ui
                                                              End Try
                                                          End Sub)
         If Not done.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(2)) Then
-            m_Invoker.Invoke(Sub() CloseAll())
+            m_Invoker.BeginInvoke(Sub() CloseAll())
             Throw New TimeoutException("a window stayed open")
         End If
         m_Invoker.EndInvoke(done)
