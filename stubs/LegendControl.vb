@@ -8,14 +8,36 @@ Namespace LegendControl
         Friend ReadOnly Owner As Legend
         Friend ReadOnly LayerHandles As New List(Of Integer)
         Private m_LayersVisible As Boolean = True
+        Private m_Text As String
+        Private m_Expanded As Boolean = True
 
         Friend Sub New(ByVal owner As Legend, ByVal handle As Integer, ByVal text As String)
             Me.Owner = owner : Me.Handle = handle : Me.Text = text
         End Sub
 
         Public ReadOnly Property Handle As Integer
+
+        ''' <summary>Setting it repaints the legend.</summary>
         Public Property Text As String
-        Public Property Expanded As Boolean = True
+            Get
+                Return m_Text
+            End Get
+            Set(ByVal value As String)
+                m_Text = value
+                Owner.Invalidate()
+            End Set
+        End Property
+
+        ''' <summary>Setting it repaints the legend, with the group's layers shown or folded away.</summary>
+        Public Property Expanded As Boolean
+            Get
+                Return m_Expanded
+            End Get
+            Set(ByVal value As Boolean)
+                m_Expanded = value
+                Owner.Invalidate()
+            End Set
+        End Property
 
         ''' <summary>Setting it shows or hides every layer of the group.</summary>
         Public Property LayersVisible As Boolean

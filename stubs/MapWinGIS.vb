@@ -3,6 +3,7 @@
 ' held in memory and edited there; Open, CreateNew, StopEditingShapes, StopEditingTable and Close
 ' read and write real .shp/.shx/.dbf files through NetTopologySuite.IO.Esri.Shapefile. Text in the
 ' .dbf is kept in Big5 (code page 950), the Traditional Chinese code page of the program's data.
+Imports NetTopologySuite.Algorithm
 Imports NetTopologySuite.Geometries
 Imports NetTopologySuite.IO.Esri
 Imports NetTopologySuite.IO.Esri.Dbf.Fields
@@ -119,9 +120,6 @@ Namespace MapWinGIS
             Return ext
         End Function
 
-        Friend Function Intersects(ByVal other As MapWinGIS.Extents) As Boolean
-            Return Not (other.xMin > m_xMax Or other.xMax < m_xMin Or other.yMin > m_yMax Or other.yMax < m_yMin)
-        End Function
 
         ''' <summary>The box around a set of points, or Nothing for none.</summary>
         Friend Shared Function Around(ByVal pts As IEnumerable(Of MapWinGIS.Point)) As MapWinGIS.Extents
@@ -390,14 +388,17 @@ Namespace MapWinGIS
             Return True
         End Function
 
-        ''' <summary>Finds the shapes whose box meets BoundBox, widened by Tolerance on every side.</summary>
+        ''' <summary>
+        ''' Finds the shapes that meet BoundBox, widened by Tolerance on every side: a polygon that
+        ''' holds or crosses it (for a box of one point, a polygon that holds the point), a line or
+        ''' point that passes through it.
+        ''' </summary>
         Public Function SelectShapes(ByVal BoundBox As MapWinGIS.Extents, ByVal Tolerance As Double, ByVal SelectMode As SelectMode, ByRef Result As Object) As Boolean
-            Dim box As New MapWinGIS.Extents
-            box.SetBounds(BoundBox.xMin - Tolerance, BoundBox.yMin - Tolerance, 0, BoundBox.xMax + Tolerance, BoundBox.yMax + Tolerance, 0)
+            Dim box As Geometry = New GeometryFactory().ToGeometry(New Envelope(BoundBox.xMin - Tolerance, BoundBox.xMax + Tolerance, BoundBox.yMin - Tolerance, BoundBox.yMax + Tolerance))
             Dim found As New List(Of Integer)
             For i As Integer = 0 To m_Shapes.Count - 1
-                Dim ext As MapWinGIS.Extents = MapWinGIS.Extents.Around(m_Shapes(i).Points)
-                If ext IsNot Nothing AndAlso ext.Intersects(box) Then found.Add(i)
+                Dim g As Geometry = ToGeometry(m_Shapes(i))
+                If g IsNot Nothing AndAlso g.Intersects(box) Then found.Add(i)
             Next
             If found.Count = 0 Then Return False
             Result = found.ToArray()
@@ -548,16 +549,25 @@ Namespace MapWinGIS
                 Case ShapeType.PolyLine
                     Return factory.CreateMultiLineString(parts.Select(Function(p) factory.CreateLineString(If(p.Length = 1, {p(0), p(0)}, p))).ToArray())
                 Case Else
-                    Dim rings As New List(Of Polygon)
+                    ' As a shapefile keeps them, a clockwise ring is an outer ring and a counter-clockwise
+                    ' one a hole in the outer ring around it; a ring that no outer ring holds is one itself.
+                    Dim shells As New List(Of LinearRing), holes As New Dictionary(Of LinearRing, List(Of LinearRing))
                     For Each p As Coordinate() In parts
                         Dim ring As New List(Of Coordinate)(p)
                         If Not ring(0).Equals2D(ring(ring.Count - 1)) Then ring.Add(ring(0).Copy())
                         While ring.Count < 4
                             ring.Insert(1, ring(0).Copy())
                         End While
-                        rings.Add(factory.CreatePolygon(ring.ToArray()))
+                        Dim r As LinearRing = factory.CreateLinearRing(ring.ToArray())
+                        Dim shell As LinearRing = If(r.IsCCW, shells.FirstOrDefault(Function(outer) PointLocation.IsInRing(r.Coordinate, outer.Coordinates)), Nothing)
+                        If shell Is Nothing Then
+                            shells.Add(r)
+                            holes(r) = New List(Of LinearRing)
+                        Else
+                            holes(shell).Add(r)
+                        End If
                     Next
-                    Return factory.CreateMultiPolygon(rings.ToArray())
+                    Return factory.CreateMultiPolygon(shells.Select(Function(outer) factory.CreatePolygon(outer, holes(outer).ToArray())).ToArray())
             End Select
         End Function
     End Class

@@ -69,6 +69,33 @@ Public Class EditLayerTests
     End Sub
 
     <Fact>
+    Public Sub AMovedParcelKeepsItsHole()
+        m_File = TestData.LandMap(Path.Combine(Folder, "A0001-學府段.shp"), 1)
+        ' A hole of 20 m from (250040, 2700040), counter-clockwise as a shapefile keeps holes.
+        Dim sf As New Shapefile
+        sf.Open(m_File)
+        sf.Shape(0).PartStarts.Add(5)
+        For Each c As Double() In {New Double() {250040, 2700040}, New Double() {250060, 2700040}, New Double() {250060, 2700060}, New Double() {250040, 2700060}, New Double() {250040, 2700040}}
+            sf.Shape(0).InsertPoint(New MapWinGIS.Point With {.x = c(0), .y = c(1)}, sf.Shape(0).numPoints)
+        Next
+        sf.StopEditingShapes(True, True)
+        Ui.WhenFileDialog(m_File)
+        Ui.Run(Sub() Main.IconAddSHP.PerformClick())
+        Ui.Run(Sub()
+                   Main.MoveShapes.PerformClick()
+                   Dim form As GARNEVIO.frmMoveSHP = GARNEVIO.My.MyProject.Forms.frmMoveSHP
+                   form.RadioBtDistMove.Checked = True
+                   form.tbDist.Text = "5"
+                   form.btMoveRight.PerformClick()
+                   form.btEnd.PerformClick()
+               End Sub)
+        Dim parcel As NetTopologySuite.Geometries.Geometry = NetTopologySuite.IO.Esri.Shapefile.ReadAllGeometries(m_File).Single()
+        Assert.Equal(1, parcel.NumGeometries)
+        Dim hole As NetTopologySuite.Geometries.Geometry = DirectCast(parcel.GetGeometryN(0), NetTopologySuite.Geometries.Polygon).InteriorRings.Single()
+        Assert.Equal(250045, hole.EnvelopeInternal.MinX, 6)
+    End Sub
+
+    <Fact>
     Public Sub ALayerDraggedOnTheMapMovesByTheDrag()
         AddLandMap()
         Dim x0, y0, x1, y1 As Double

@@ -40,6 +40,25 @@ Public Class ParcelQueryTests
     End Sub
 
     <Fact>
+    Public Sub APickBesideAParcelInsideItsBoxFindsNothing()
+        Dim file As String = TestData.LandMap(Path.Combine(Folder, "a0001-學府段.shp"))
+        ' Parcel 1 becomes the triangle below the line from (250000, 2700100) to (250100, 2700000).
+        Dim sf As New MapWinGIS.Shapefile
+        sf.Open(file)
+        sf.Shape(0).Point(2).y = 2700000
+        sf.StopEditingShapes(True, True)
+        Ui.WhenFileDialog(file)
+        Ui.Run(Sub() Main.IconAddSHP.PerformClick())
+        Dim lm As Integer = LayerNamed("a0001-學府段")
+        Dim before As Color = LineColor(lm, 0)
+        Ui.Run(Sub() Main.LandMapIdentify.PerformClick())
+        Dim p As Drawing.Point = PixelOf(250080, 2700080)
+        ClickMap(p.X, p.Y)
+        Assert.Equal(before.ToArgb(), LineColor(lm, 0).ToArgb())
+        Assert.Null(Ui.Run(Function() Main.DGVidentifierInfo.DataSource))
+    End Sub
+
+    <Fact>
     Public Sub ATypedLandNumberIsFoundZoomedToAndListed()
         Dim lm As Integer = AddLandMap()
         Dim listed() As String = Nothing
