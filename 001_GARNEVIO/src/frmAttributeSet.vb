@@ -135,7 +135,7 @@ Public Class frmAttributeSet
             FontSize = FontDialog1.Font.Size.ToString
             tbFontStyle.Text = FontStyle
             tbFontSize.Text = FontSize
-            tbPreview.Font = FontDialog1.Font
+            tbPreview.Font = CType(FontDialog1.Font.Clone(), Font)
             tbPreview.Text = "TEST! 測試!"
         End If
     End Sub

@@ -156,7 +156,7 @@ Module CoordinateShapefileExporter
                 ' Colours are read from the layer given by layerHandel, not from the new copy.
                 ' They are stored as "R-G-B" text, for example yellow as 255-255-0.
                 If get_myClass() = "Polygon" Or get_myClass() = "Line" Then
-                    If h = 1 Then
+                    If h = 0 Then
                         xlinecolor = frmMain.mapMain.ShapeLineColor(layerHandel, h).R & "-" & frmMain.mapMain.ShapeLineColor(layerHandel, h).G & "-" & frmMain.mapMain.ShapeLineColor(layerHandel, h).B
                     End If
 

@@ -358,13 +358,13 @@ Partial Public Class frmGPS
             ' The full accuracy value is kept, not the halved one shown above.
             GpsErr = e.Position.Location.HorizontalAccuracy
             Dim commocord() As String = ConvertQ(lat, lon).Split(",")
-            degree = Course(commocord(0), commocord(1))
+            degree = Course(commocord(1), commocord(0))
             frmMain.lbNorth.Text = degree & " 度"
             frmMain.VDOP.Text = "----公尺"
             ' This has to come after the Course call, because Course measures against the previous
             ' stored position. Storing it first would always give a zero step.
-            lat_S = CDbl(commocord(0))
-            lon_S = CDbl(commocord(1))
+            lat_S = CDbl(commocord(1))
+            lon_S = CDbl(commocord(0))
         End If
     End Sub
 
@@ -397,11 +397,11 @@ Partial Public Class frmGPS
                     ' The replayed points carry no accuracy, so a fixed 1 is used.
                     GpsErr = 1
                     Dim commocord() As String = ConvertQ(Y, X).Split(",")
-                    degree = Course(commocord(0), commocord(1))
+                    degree = Course(commocord(1), commocord(0))
                     frmMain.lbNorth.Text = degree & " 度"
                     frmMain.VDOP.Text = "----公尺"
-                    lat_S = CDbl(commocord(0))
-                    lon_S = CDbl(commocord(1))
+                    lat_S = CDbl(commocord(1))
+                    lon_S = CDbl(commocord(0))
                     ' Lets the window repaint and handle input between replayed lines. Without it,
                     ' the whole file would run before anything is drawn.
                     Application.DoEvents()

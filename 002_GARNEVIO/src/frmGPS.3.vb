@@ -222,9 +222,9 @@ Partial Public Class frmGPS
         Dim beforeRotateY(4) As Double
 
         Dim BrotateDegree As Double
-        ' RotatePoint turns clockwise. The unrotated tip points toward -y, so the tip ends at math
-        ' angle degree. With degree = 0 it points to +x, and with 90 it points to +y.
-        BrotateDegree = 270 - degree
+        ' RotatePoint turns clockwise. The unrotated tip points toward -y (south), so turning it by
+        ' 180 + degree points it along the bearing degree: 0 points it to +y, 90 to +x.
+        BrotateDegree = 180 + degree
 
         ' Points 0 and 4 are both the tip, so the outline tip, left wing, notch, right wing closes
         ' on itself.

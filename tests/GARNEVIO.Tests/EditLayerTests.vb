@@ -213,6 +213,28 @@ Public Class EditLayerTests
     End Sub
 
     <Fact>
+    Public Sub ALabelFontPickedTwiceIsShownWhileTheProgramGoesOn()
+        AddLandMap()
+        For Each size As String In {"12", "20"}
+            Ui.WhenDialog(Of FontDialog)(Sub(d, f)
+                                             Ui.Field(Of ListBox)(d, "fontsizeListBox").SelectedItem = size
+                                             Ui.Field(Of Button)(d, "okButton").PerformClick()
+                                         End Sub)
+        Next
+        Dim shown As Single
+        Ui.WhenShown(Of GARNEVIO.frmAttributeSet)(Sub(f)
+                                                      f.btnFontSet.PerformClick()
+                                                      f.btnFontSet.PerformClick()
+                                                      f.tbPreview.Refresh()
+                                                      shown = f.tbPreview.Font.Size
+                                                      f.Close()
+                                                  End Sub)
+        Ui.Run(Sub() Main.LBAttributeSet.PerformClick())
+        Assert.Equal(20, shown)
+        Assert.True(Ui.Run(Function() Main.Visible And Not Main.IsDisposed))
+    End Sub
+
+    <Fact>
     Public Sub AForestryLayerIsCreatedAndTakesANewFieldWhileOtherLayersAreRefused()
         Dim name As String = "造林" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim layerFile As String = Program.DataDir & "/Forestry/" & name & ".shp"

@@ -100,7 +100,7 @@ Public Class ExportTests
         Dim layer As Integer = LayerNamed("a0001")
         Ui.Run(Sub()
                    Main.mapMain.ShapeLayerFillColor(layer) = RGB(10, 20, 30)
-                   Main.mapMain.ShapeLineColor(layer, 1) = RGB(200, 0, 0)
+                   Main.mapMain.ShapeLayerLineColor(layer) = RGB(0, 0, 255)
                End Sub)
         Dim copy As String = Path.Combine(Folder, "a0001_wgs84.shp")
         Ui.Run(Sub() GARNEVIO.CoordinateShapefileExporter.SaveShapefileWithWgs84Coordinates(landMap, copy, True, layer))
@@ -114,7 +114,7 @@ Public Class ExportTests
         Assert.Equal({"1", "2", "3"}, Enumerable.Range(0, 3).Select(Function(i) CStr(sf.CellValue(6, i))).ToArray())
         Assert.Equal({"1", "2", "3"}, Enumerable.Range(0, 3).Select(Function(i) CStr(sf.CellValue(14, i))).ToArray())
         Assert.Equal("10-20-30", sf.CellValue(12, 2))
-        Assert.Equal("200-0-0", sf.CellValue(13, 2))
+        Assert.Equal({"0-0-255", "0-0-255"}, {sf.CellValue(13, 0), sf.CellValue(13, 2)})
         Assert.Equal(121.00147901, CDbl(sf.CellValue(10, 1)), 6)
         Assert.Equal(24.40656287, CDbl(sf.CellValue(11, 1)), 6)
         Dim ext As Extents = sf.Shape(1).Extents

@@ -78,6 +78,32 @@ Public Class GpsTests
         Return dir
     End Function
 
+    ''' <summary>Shows 400 m of ground away from the positions, so the first fix centres the map on itself at that scale.</summary>
+    Private Sub ShowGround()
+        Dim view As New Extents
+        view.SetBounds(250000, 2700000, 0, 250400, 2700400, 0)
+        Main.mapMain.Extents = view
+    End Sub
+
+    ''' <summary>
+    ''' On the forms' thread: whether the red arrow at the position shown points along the bearing,
+    ''' its tip a marker's length (the scale over 200, in metres) that way and not the other way.
+    ''' </summary>
+    Private Function ArrowPointsTo(ByVal bearing As Double) As Boolean
+        Dim m As Match = Regex.Match(Main.TWD97.Text, "N : (\S+)  E : (\S+)")
+        Dim length As Integer = CInt(CInt(Main.showScale.Text.Split(":"c)(1)) / 200)
+        Dim view As Extents = Main.mapMain.Extents
+        Dim shot As Bitmap = Main.mapMain.SnapShot(view).Picture
+        Dim redNear As Func(Of Double, Double, Boolean) =
+            Function(x, y)
+                Dim px As Integer = CInt((x - view.xMin) / (view.xMax - view.xMin) * shot.Width), py As Integer = CInt((view.yMax - y) / (view.yMax - view.yMin) * shot.Height)
+                Return Enumerable.Range(px - 2, 5).Any(Function(i) Enumerable.Range(py - 2, 5).Any(Function(j) shot.GetPixel(i, j).ToArgb() = Color.Red.ToArgb()))
+            End Function
+        Dim dx As Double = Math.Sin(bearing * Math.PI / 180) * length, dy As Double = Math.Cos(bearing * Math.PI / 180) * length
+        Dim x0 As Double = CDbl(m.Groups(2).Value), y0 As Double = CDbl(m.Groups(1).Value)
+        Return redNear(x0 + dx, y0 + dy) And Not redNear(x0 - dx, y0 - dy)
+    End Function
+
     Private Function DrawingLabels() As String()
         Return Drawings().SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray()
     End Function
@@ -86,6 +112,7 @@ Public Class GpsTests
     Public Sub NmeaOnTheSerialPort()
         Dim gps As GARNEVIO.frmGPS = OpenGps()
         Ui.Run(Sub()
+                   ShowGround()
                    Assert.Contains("/dev/ttyUSB9", gps.cbComPorts.Items.Cast(Of String))
                    gps.RadioBtn_GPS.Checked = True
                    gps.cbComPorts.SelectedItem = "/dev/ttyUSB9"
@@ -96,7 +123,10 @@ Public Class GpsTests
                    Assert.Equal({"25.03", "121.5645"}, {Main.Lat.Text, Main.lon.Text})
                    Assert.Equal({"3D", "2.50", "1.30", "2.10"}, {Main.fixedType.Text, Main.PDOP.Text, Main.HDOP.Text, Main.VDOP.Text})
                    Assert.Equal("45.6公尺", Main.elevation.Text)
-                   Assert.Equal({"19 公里/小時", "84.4 度"}, {Main.lbSPH.Text, Main.lbNorth.Text})
+                   Assert.Equal({"19 公里/小時", "30 度"}, {Main.lbSPH.Text, Main.lbNorth.Text})
+                   ' The arrow takes the course at the next fix.
+                   Ui.WaitFor(Function() ArrowPointsTo(30), 10)
+                   Assert.True(ArrowPointsTo(30))
                    Assert.Contains("$GPRMC,123519,A,2501.8000,N", Main.TextBox1.Text)
                    Assert.Equal({4S, 5S, 9S, 12S, 24S, 25S}, DirectCast(gps.GetType().GetField("_oldSatsID", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(gps), Short()).Take(6).ToArray())
                    Assert.True(gps.btnGpsPointSave.Enabled)
@@ -121,7 +151,7 @@ Public Class GpsTests
                                        "$GPGSA,A,3,04,05,,09,12,,,24,,,,,2.50,1.30,2.10*39",
                                        "$GPGSV,2,1,06,04,45,120,40,05,30,200,35,09,60,045,42,12,15,300,30*7A",
                                        "$GPGSV,2,2,06,24,50,090,38,25,10,010,*4B",
-                                       "$GPRMC,123519,A,2501.8000,N,12133.8700,E,010.0,084.4,151226,003.1,W*6A", ""})
+                                       "$GPRMC,123519,A,2501.8000,N,12133.8700,E,010.0,030.0,151226,003.1,W*69", ""})
         Dim here As String = Path.GetDirectoryName(GetType(Program).Assembly.Location)
         Using receiver As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", """" & Path.Combine(here, "gps-receiver.sh") & """ """ & sentences & """") With {.UseShellExecute = False})
             Try
@@ -151,9 +181,6 @@ Public Class GpsTests
                        Ui.WaitFor(Function() Main.Lat.Text = "25.031")
                        Assert.Equal({"3D", "13 公尺", "2.5公尺(半徑)", "----公尺"}, {Main.fixedType.Text, Main.elevation.Text, Main.HDOP.Text, Main.VDOP.Text})
                        Assert.Equal("Have location", Main.GPSst.Text)
-                       ' Course is handed the fixes' easting and northing: for this step, 100.5 m east and
-                       ' 111.2 m north, it gives 48.
-                       Assert.Equal("48 度", Main.lbNorth.Text)
                        gps.btnGpsPointSave.PerformClick()
                        gps.btnGpsPointSave.PerformClick()
                    End Sub)
@@ -170,6 +197,37 @@ Public Class GpsTests
         Assert.Equal(here(0), sf.Shape(1).Point(0).x, 2)
         Assert.True(LayerNamed("GPSPoints") >= 0)
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
+    End Sub
+
+    <Fact>
+    Public Sub WalkingNorthEastAndSouthTurnsTheHeadingAndTheArrow()
+        Dim positions As String = Path.Combine(Folder, "walk.txt")
+        ' Up the central meridian, where north on the map is north, then east, south and west,
+        ' about 110 m a step.
+        File.WriteAllLines(positions, {"24.4,121", "24.401,121", "24.401,121.001", "24.4,121.001", "24.4,121"})
+        Environment.SetEnvironmentVariable("GARNEVIO_LOCATION_FILE", positions)
+        Dim gps As GARNEVIO.frmGPS = OpenGps()
+        Try
+            Ui.Run(Sub()
+                       ShowGround()
+                       gps.RadioBtn_GNSS.Checked = True
+                       gps.btGPSstart.PerformClick()
+                       Ui.WaitFor(Function() Main.Lat.Text = "24.401" And Main.lon.Text = "121")
+                       Assert.Equal("0 度", Main.lbNorth.Text)
+                       ' The arrow is drawn as a fix comes in, before its heading is worked out, so it
+                       ' points along the step before.
+                       For Each leg In {New With {.Lat = "24.401", .Lon = "121.001", .Heading = 90, .Arrow = 0},
+                                        New With {.Lat = "24.4", .Lon = "121.001", .Heading = 180, .Arrow = 90},
+                                        New With {.Lat = "24.4", .Lon = "121", .Heading = 270, .Arrow = 180}}
+                           Ui.WaitFor(Function() Main.Lat.Text = leg.Lat And Main.lon.Text = leg.Lon)
+                           Assert.Equal(leg.Heading & " 度", Main.lbNorth.Text)
+                           Assert.True(ArrowPointsTo(leg.Arrow), "arrow at " & leg.Arrow)
+                       Next
+                       gps.btGPSclose.PerformClick()
+                   End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("GARNEVIO_LOCATION_FILE", Nothing)
+        End Try
     End Sub
 
     <Fact>
