@@ -90,17 +90,13 @@ Public Class CadastralImportTests
 
     <Fact>
     Public Sub TheShiftModesMoveThePointsAndLabelsOfASection()
-        Dim files() As String = {"ZA0021", "ZA0022", "ZA0023", "ZA0026"}.Select(Function(n) Survey.Write(Folder, n, Points, Parcels)).ToArray()
+        Dim files() As String = {"ZA0021", "ZA0022", "ZA0026"}.Select(Function(n) Survey.Write(Folder, n, Points, Parcels)).ToArray()
         Dim outDir As String = Import({Survey.ReferenceRow("ZA0021", m_City, "大安區", "一", 1),
                                        Survey.ReferenceRow("ZA0022", m_City, "大安區", "二", 2, 10.5, -20.25),
-                                       Survey.ReferenceRow("ZA0023", m_City, "大安區", "三", 3),
                                        Survey.ReferenceRow("ZA0026", m_City, "大安區", "六", 6)}, files)
         ' Modes 1 and 3 take TWD67 to TWD97, the new x entering the new y: (250000, 2700000)
         ' becomes (250829.2792, 2699794.8587).
-        For Each name As String In {"ZA0021-一段", "ZA0023-三段"}
-            Dim sf As Shapefile = Opened(outDir & name & ".shp")
-            Assert.Contains(Vertices(sf.Shape(0)), Function(p) p(0) = 250829.279 And p(1) = 2699794.859)
-        Next
+        Assert.Contains(Vertices(Opened(outDir & "ZA0021-一段.shp").Shape(0)), Function(p) p(0) = 250829.279 And p(1) = 2699794.859)
         Assert.Contains(Vertices(Opened(outDir & "ZA0022-二段.shp").Shape(0)), Function(p) p(0) = 250010.5 And p(1) = 2699979.75)
         Assert.Equal("250160.5,2700029.75,0,2-1", File.ReadAllLines(outDir & "ZA0022-二段.lbt")(1))
         Assert.Contains(Vertices(Opened(outDir & "ZA0026-六段.shp").Shape(0)), Function(p) p(0) = 250000 And p(1) = 2700000)

@@ -104,10 +104,6 @@ Public Class GpsTests
         Return redNear(x0 + dx, y0 + dy) And Not redNear(x0 - dx, y0 - dy)
     End Function
 
-    Private Function DrawingLabels() As String()
-        Return Drawings().SelectMany(Function(d) d.Labels).Select(Function(l) l.Text).ToArray()
-    End Function
-
     ''' <summary>Run in a child process that preloads the serial shim; the receiver stand-in is already sending.</summary>
     Public Sub NmeaOnTheSerialPort()
         Dim gps As GARNEVIO.frmGPS = OpenGps()
@@ -241,7 +237,7 @@ Public Class GpsTests
         Replay(gps, {25.03, 121.5645})
         Dim d As Integer = Distance(307000, 2769300)
         Assert.Equal("    設定導航至TWD97坐標 (307000,2769300), 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
-        Assert.Contains(" 導航目標點", DrawingLabels())
+        Assert.Contains(" 導航目標點", Drawings().SelectMany(Function(list) list.Labels).Select(Function(l) l.Text))
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
 
         gps = OpenGps()
