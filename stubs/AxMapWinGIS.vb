@@ -379,6 +379,11 @@ Namespace AxMapWinGIS
             Invalidate()
         End Sub
 
+        ''' <summary>The handle of the layer at this position in the drawing order, bottom layer first; -1 past the ends.</summary>
+        Public Function get_LayerHandle(ByVal LayerPosition As Integer) As Integer
+            Return If(LayerPosition >= 0 And LayerPosition < m_DrawOrder.Count, m_DrawOrder(LayerPosition), -1)
+        End Function
+
         Public Shadows Function get_GetObject(ByVal LayerHandle As Integer) As Object
             Return GetObject(LayerHandle)
         End Function

@@ -21,11 +21,11 @@ Public Class frmAddGPSTracks
     Private Sub btAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAdd.Click
         Dim i As Short
 
-        For i = 0 To frmMain.Legend1.Layers.Count - 1
+        For i = frmMain.Legend1.Layers.Count - 1 To 0 Step -1
             ' Drop the old temp layer from the map before its files are deleted and rebuilt, so
             ' only one track shows.
-            If frmMain.Legend1.Map.LayerName(i) = "gpstrack" Then      '----------移除暫存檔案----------------
-                frmMain.Legend1.Layers.Remove(i)
+            If frmMain.Legend1.Map.LayerName(frmMain.mapMain.get_LayerHandle(i)) = "gpstrack" Then      '----------移除暫存檔案----------------
+                frmMain.Legend1.Layers.Remove(frmMain.mapMain.get_LayerHandle(i))
                 frmMain.Legend1.Refresh()
             End If
         Next
@@ -103,6 +103,7 @@ Public Class frmAddGPSTracks
         Catch ex As Exception
             MsgBox("軌跡紀錄檔格式錯誤!  紀錄檔無法匯入!", MsgBoxStyle.OkOnly, "錯誤")
             FileClose(1)
+            objShpFile.Close()
             chkTempPolyline = False
         End Try
     End Sub
@@ -165,9 +166,8 @@ Public Class frmAddGPSTracks
             Dim trackNames, trackNames2 As String
 
             For Each chkTrackFiles In allTrackFiles
-                ' Dropping exactly 20 leading characters only leaves the bare file name when
-                ' DataDir & "\GPSTrack\" is 20 characters long; the next line then strips ".trk".
-                trackNames = chkTrackFiles.Remove(0, 20)
+                ' The bare file name; the next line strips ".trk".
+                trackNames = Path.GetFileName(chkTrackFiles)
                 trackNames2 = trackNames.Remove(trackNames.Length - 4, 4)
                 lbGPSTracks.Items.Add(trackNames2)
             Next

@@ -234,7 +234,7 @@ Public Class frmAttributeSet
             End If
 
             If cbField1Position.SelectedIndex < 0 Then
-                cbField1Position.SelectedIndex = Field1TxtPosition = 1
+                cbField1Position.SelectedIndex = 1
             ElseIf Field1TxtPosition >= 0 Then
                 Field1TxtPosition = cbField1Position.SelectedIndex
             End If
@@ -377,10 +377,11 @@ Public Class frmAttributeSet
                     If OneLineTxt = "" Then
                         Exit While
                     End If
-                    strArr = Split(OneLineTxt, ",")
+                    strArr = Split(OneLineTxt, ",", 4)
                     ' Only position, angle and text come from the cache; colour and alignment are
-                    ' the current dialog values.
-                    frmMain.mapMain.AddLabelEx(LayerHandle, strArr(3), FontColor, Val(strArr(0)), Val(strArr(1)), Field1TxtPosition, Val(strArr(2)))
+                    ' the current dialog values. The text keeps its commas; a line without all four
+                    ' parts is skipped.
+                    If strArr.Length = 4 Then frmMain.mapMain.AddLabelEx(LayerHandle, strArr(3), FontColor, Val(strArr(0)), Val(strArr(1)), Field1TxtPosition, Val(strArr(2)))
                 End While
                 FileClose(14)
             End If
@@ -424,7 +425,7 @@ Public Class frmAttributeSet
         ' applied above.
         LineWidth = PolygonOutLineWidthSet.SelectedIndex + 1
         '********設定點與線的顏色
-        If sf_type = MapWinGIS.ShpfileType.SHP_POINT Then
+        If sf.ShapefileType = MapWinGIS.ShpfileType.SHP_POINT Then
             Dim spFilled As UInteger = Convert.ToUInt32(RGB(255, 128, 0))
             Dim PointsiZ As Single = 5
             '點符號顏色

@@ -8,7 +8,7 @@ Public Class frmCreateForestryLayer
 
     '建立
     Private Sub btCreate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCreate.Click
-        ' The folder must exist before GetFiles below, which fails on a missing folder.
+        ' The folder must exist before the layer is created in it.
         If System.IO.Directory.Exists(frmMain.DataDir & "\Forestry\") = False Then
             System.IO.Directory.CreateDirectory(frmMain.DataDir & "\Forestry\")
         End If
@@ -35,7 +35,7 @@ Public Class frmCreateForestryLayer
                 Next
             End If
         Catch ex As Exception
-            MsgBox("年度及計畫名稱欄位尚未填寫!", MsgBoxStyle.OkOnly, "注意")
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "注意")
         End Try
 
     End Sub
@@ -108,6 +108,7 @@ Public Class frmCreateForestryLayer
         ' Passing True writes the inserted fields to the shapefile; ending the edit without it
         ' would leave the new fields unsaved.
         ForestryStatus = ForestrySf.StopEditingShapes(True)
+        ForestrySf.Close()
 
     End Sub
 

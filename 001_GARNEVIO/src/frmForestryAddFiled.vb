@@ -71,11 +71,10 @@ Public Class frmForestryAddFiled
         End Select
         fld.Key = ""
         fld.Width = fldWidth
-        frmMain.Legend1.Layers.Remove(frmMain.Legend1.SelectedLayer)
 
         'Add the field to the shapefile's attribute table
         sf.StartEditingTable()
-        Dim fieldIndex As Integer = 3
+        Dim fieldIndex As Integer = numFields
         sf.EditInsertField(fld, fieldIndex)
         sf.StopEditingTable(True)
         Return numFields

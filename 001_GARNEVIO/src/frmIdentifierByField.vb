@@ -29,8 +29,8 @@ Public Class frmIdentifierByField
                 Next iField
 
                 ' Setting the index fires cbSelectedField_SelectedIndexChanged, which fills the
-                ' data list, so the layer needs at least one field.
-                cbSelectedField.SelectedIndex = 0
+                ' data list; a layer without fields leaves both lists empty.
+                If cbSelectedField.Items.Count > 0 Then cbSelectedField.SelectedIndex = 0
 
             Else
                 Call MsgBox("該圖層可能是影像圖層,沒有屬性欄位可顯示,請重新選取圖層!", MsgBoxStyle.OkOnly, "注意!")
@@ -63,10 +63,10 @@ Public Class frmIdentifierByField
         ' Entry i is the value of shape i, which lets btOK_Click use the list index directly as
         ' the shape index.
         For shp = 0 To sf.NumShapes - 1
-            cbSelectedData.Items.Add(sf.CellValue(selectedFieldIndex, shp))
+            cbSelectedData.Items.Add("" & sf.CellValue(selectedFieldIndex, shp))
         Next
-        ' This needs at least one shape in the layer.
-        cbSelectedData.SelectedIndex = 0
+        ' A layer without shapes leaves the list empty.
+        If cbSelectedData.Items.Count > 0 Then cbSelectedData.SelectedIndex = 0
     End Sub
 
 

@@ -164,6 +164,9 @@ Public Class frmIdentifierByLandNum
         frmMain.mapMain.ZoomToShape(LayerHandle, shp) '到選的Shape位置
         ' The highlight is a red outline one unit wider than the layer's own line width.
         Dim LineWidth As Short = frmMain.mapMain.ShapeLayerLineWidth(LayerHandle) '取得原線寬
+        ' Setting the layer's own colour and width again takes the earlier highlights off.
+        frmMain.mapMain.ShapeLayerLineColor(LayerHandle) = frmMain.mapMain.ShapeLayerLineColor(LayerHandle)
+        frmMain.mapMain.ShapeLayerLineWidth(LayerHandle) = LineWidth
         frmMain.mapMain.ShapeLineColor(LayerHandle, shp) = Convert.ToUInt32(RGB(255, 10, 10)) '改變目前Shape的顏色
         frmMain.mapMain.ShapeLineWidth(LayerHandle, shp) = LineWidth + 1 '改變目前Shape的線寬
         IdentifierData(shp) '顯示屬性表

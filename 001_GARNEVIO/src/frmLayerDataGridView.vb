@@ -7,12 +7,12 @@ Public Class frmLayerDataGridView
         SaveFileDialog1.Filter = "Excel CSV file (*.csv)|*.csv"
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             PB1.Minimum = 0
-            ' Maximum is the last row index, keeping PB1.Value = i in range; 50 rows give 0 to 49.
-            PB1.Maximum = DataGridView1.RowCount - 1
+            ' Maximum is the last row index, keeping PB1.Value = i in range; 50 rows give 0 to 49, none 0.
+            PB1.Maximum = Math.Max(DataGridView1.RowCount - 1, 0)
             For i = 0 To DataGridView1.RowCount - 1
                 For j As Integer = 0 To DataGridView1.ColumnCount - 1
-                    ' Each field gets a leading comma, so every line starts with an empty column.
-                    strOut &= "," & DataGridView1(j, i).Value.ToString()
+                    ' Fields are quoted, with their quotes doubled, and separated by commas.
+                    strOut &= If(j = 0, "", ",") & """" & DataGridView1(j, i).Value.ToString().Replace("""", """""") & """"
                 Next
                 strOut &= vbNewLine
                 PB1.Value = i

@@ -272,7 +272,6 @@ Partial Public Class frmMain
             'prompt the user for a new name
             Dim inpt As New InputForm() '用來為給定組輸入新名稱的自訂輸入對話
             inpt.Name = Legend1.Groups.ItemByHandle(m_GroupHandle).Text  '默認顯示當前名稱
-            inpt.Name = Str(m_GroupHandle)  '默認顯示當前名稱
 
             Dim inputName As String = Nothing   '將保存新圖層名稱
             If inpt.ShowDialog(Me) = DialogResult.OK Then   '顯示用於輸入新層名的自定義對話 
@@ -442,6 +441,7 @@ Partial Public Class frmMain
         ' 960-pixel-wide map at 96 dpi is 10 inches, which is 0.254 m. An extent 254 map units
         ' wide then shows as 1 : 1000. This assumes map units are meters.
         Dim LogPixY As Double = GetDeviceCaps(hdc, 88)  '獲取當前螢幕解析度
+        ReleaseDC(0, hdc)
         Dim LogPixsY As Double = (Ymax / LogPixY)  '轉換為英吋(Inch)
         Dim LogPixcmY As Double = LogPixsY * 2.54 / 100  '轉換為公尺(Meter)
 
@@ -462,12 +462,12 @@ Partial Public Class frmMain
                 sf = mapMain.GetObject(i)
                 ' The .lbs file sits beside the shapefile with the same base name. Its first line
                 ' is "largest,smallest" scale denominator. With "5000,500", labels show at 1 :
-                ' 1000 and hide at 1 : 10000. A line without a comma makes sary(1) throw.
+                ' 1000 and hide at 1 : 10000. A line without a comma reads the smallest as 0.
                 ' Non-numeric fields read as 0.
                 TotalL = System.IO.Path.GetDirectoryName(sf.Filename) & "\" & System.IO.Path.GetFileNameWithoutExtension(sf.Filename) & ".lbs"
                 If System.IO.File.Exists(TotalL) Then
                     FileOpen(10, TotalL, OpenMode.Input)
-                    Dim Strr As String : Dim sary() As String : Strr = LineInput(10) : sary = Split(Strr, ",")
+                    Dim Strr As String : Dim sary() As String : Strr = LineInput(10) : sary = Split(Strr & ",", ",")
                     Dim LO As Integer = Val(sary(0))
                     Dim Lt As Integer = Val(sary(1))
                     If ScaleIs <= LO And ScaleIs >= Lt Then

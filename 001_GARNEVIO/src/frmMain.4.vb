@@ -19,6 +19,7 @@ Partial Public Class frmMain
         ByVal nYSrc As Integer, _
         ByVal dwRop As Integer) As Boolean
     Private Declare Function GetWindowDC Lib "user32" (ByVal hwnd As Integer) As Integer
+    Private Declare Function ReleaseDC Lib "user32" (ByVal hwnd As Integer, ByVal hdc As Integer) As Integer
     Private Declare Function GetDeviceCaps Lib "gdi32" (ByVal hdc As Integer, ByVal nIndex As Integer) As Integer
 
     Private Sub mnuExportToBitMap_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExportToBitMap.Click
@@ -383,6 +384,7 @@ Partial Public Class frmMain
 
         If SaveFD.ShowDialog() = DialogResult.OK Then
             ' Output mode overwrites any existing file.
+            fullName = SaveFD.FileName
             FileOpen(1, SaveFD.FileName, OpenMode.Output)
             PrintLine(1, str)
         End If
@@ -494,11 +496,11 @@ Partial Public Class frmMain
         Dim dataLength, GroupNumber, LayerGroup, ByteID, LayerV As Integer
         Dim LayerName As String
 
-        ' The legend is cleared before the dialog opens, so cancelling still leaves an empty map.
-        Legend1.Groups.Clear()
-        Legend1.Layers.Clear()
+        ' The legend is cleared once a project is chosen, so cancelling leaves the map as it is.
         dlgOpenProject.Filter = "專案檔(*.prj)|*.prj"
         If dlgOpenProject.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Legend1.Groups.Clear()
+            Legend1.Layers.Clear()
             fullName = dlgOpenProject.FileName
             Dim shortPrjName = IO.Path.GetFileNameWithoutExtension(fullName)
 

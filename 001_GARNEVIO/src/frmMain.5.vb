@@ -91,9 +91,9 @@ Partial Public Class frmMain
                 Str = LineInput(4)
                 ' A blank line ends reading, and any lines after it are ignored.
                 If Str = "" Then Exit While
-                ' Each line is "dx,dy,angle,text". Text containing a comma is cut at it, and fewer
-                ' than four fields throws.
-                QL_values = Split(Str, ",")
+                ' Each line is "dx,dy,angle,text"; the text keeps its commas, and fewer than four
+                ' fields throws.
+                QL_values = Split(Str, ",", 4)
                 Dx = Val(QL_values(0))
                 Dy = Val(QL_values(1))
                 Angle = Val(QL_values(2))
@@ -134,7 +134,7 @@ Partial Public Class frmMain
             'Label Style
             mapMain.set_UseLabelCollision(LayerHandle, True)
             mapMain.set_LayerLabelsScale(LayerHandle, False)
-            mapMain.set_LayerLabelsVisible(LayerHandle, False)
+            mapMain.set_LayerLabelsVisible(LayerHandle, IsActive = 1)
         End If
         Return ""
 

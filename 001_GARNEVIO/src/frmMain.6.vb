@@ -540,9 +540,10 @@ Partial Public Class frmMain
                                         aa = NumBuffer.Substring(XU2, 1)
                                         ' A "+" or "-" flag makes an arc point (1) only when its
                                         ' number differs from its neighbours. A repeated number
-                                        ' stays a straight vertex (0). The first point is checked
-                                        ' against the next one and the last against the previous
-                                        ' one.
+                                        ' stays a straight vertex (0). A point is checked against
+                                        ' the previous one here, and against the next one when
+                                        ' that is read.
+                                        If XU6 > 0 AndAlso cood(XU6, 0) = cood(XU6 - 1, 0) Then cood(XU6 - 1, 1) = 0
                                         If aa = "+" Or aa = "-" Then
 
                                             If XU6 = XU5 - 1 Then
@@ -639,8 +640,8 @@ Partial Public Class frmMain
                                         A3 = RefN(cood(ii9 + 1, 0), 0)
                                         AH = RefN(cood(ii9 + 1, 0), 1)
                                     End If
-                                    H1 = Math.Sqrt((Math.Abs(A1 - XX1)) ^ 2 + (Math.Abs(A1 - A3)) ^ 2)
-                                    H2 = Math.Sqrt((Math.Abs(A1 - A3)) ^ 2 + (Math.Abs(A1 - A3)) ^ 2)
+                                    H1 = Math.Sqrt((Math.Abs(A1 - XX1)) ^ 2 + (Math.Abs(A2 - YY1)) ^ 2)
+                                    H2 = Math.Sqrt((Math.Abs(A1 - A3)) ^ 2 + (Math.Abs(A2 - AH)) ^ 2)
                                     ' When either value is below 0.1, the arc is not expanded and
                                     ' the point is added as an ordinary vertex.
                                     If H1 < 0.1 Or H2 < 0.1 Then
@@ -751,7 +752,7 @@ Partial Public Class frmMain
                                         End If
                                     End While
                                 End Using
-                            Catch
+                            Catch ex As IO.IOException
                                 MsgBox("地段代碼檔 " & DataDir & "\References\" & AreaName & ".txt" & "  不存在!!")
                                 Exit Sub
                             End Try
@@ -910,14 +911,14 @@ Partial Public Class frmMain
             ' MSG and iErrorState accumulate across all selected files. The log is written once,
             ' only when at least one file or point failed.
             If iErrorState = True Then
-                FileOpen(5, "c:\error.txt", OpenMode.Output)
+                FileOpen(5, DataDir & "\error.txt", OpenMode.Output)
                 Print(5, MSG)
                 FileClose(5)
-                MsgBoxResault = MsgBox("所有檔案轉檔完成,但有資料匯入時發生錯誤而未被匯入,檢視錯誤資訊請開啟 C:\error.txt 檔案?", MsgBoxStyle.YesNo, "資料匯入完成!")
+                MsgBoxResault = MsgBox("所有檔案轉檔完成,但有資料匯入時發生錯誤而未被匯入,檢視錯誤資訊請開啟 " & DataDir & "\error.txt 檔案?", MsgBoxStyle.YesNo, "資料匯入完成!")
                 Select Case MsgBoxResault
                     Case DialogResult.Yes
                         ' Notepad is opened only when the user answers Yes.
-                        Shell("notepad.exe C:\error.txt ")
+                        Shell("notepad.exe " & DataDir & "\error.txt ")
                 End Select
             Else
                 MsgBox("所有檔案轉檔完成!!!", , "資料匯入完成!")

@@ -440,18 +440,18 @@ Partial Public Class frmMain
                 shpfiledir = Path.GetDirectoryName(objShapefile.Filename)
                 shpfilename = Path.GetFileNameWithoutExtension(objShapefile.Filename)
                 Dim fileInfo_Shp As New FileInfo(shpfiledir & "\" & shpfilename & ".shp")
-                ' All five files (.shp, .shx, .dbf, .lbt, .lbs) must exist. CopyTo throws on a
-                ' missing one before the move form opens. Overwriting keeps only the state from
-                ' before the latest move.
+                ' The .shp, .shx and .dbf must exist, and CopyTo throws on a missing one before the
+                ' move form opens; .lbt and .lbs are copied when the layer has them. Overwriting
+                ' keeps only the state from before the latest move.
                 fileInfo_Shp.CopyTo(shpfiledir & "\" & shpfilename & ".Shp.Bak", True)
                 Dim fileInfo_Shx As New FileInfo(shpfiledir & "\" & shpfilename & ".shx")
                 fileInfo_Shx.CopyTo(shpfiledir & "\" & shpfilename & ".Shx.Bak", True)
                 Dim fileInfo_Dbf As New FileInfo(shpfiledir & "\" & shpfilename & ".dbf")
                 fileInfo_Dbf.CopyTo(shpfiledir & "\" & shpfilename & ".Dbf.Bak", True)
                 Dim fileInfo_Lbt As New FileInfo(shpfiledir & "\" & shpfilename & ".lbt")
-                fileInfo_Lbt.CopyTo(shpfiledir & "\" & shpfilename & ".Lbt.Bak", True)
+                If fileInfo_Lbt.Exists Then fileInfo_Lbt.CopyTo(shpfiledir & "\" & shpfilename & ".Lbt.Bak", True)
                 Dim fileInfo_Lbs As New FileInfo(shpfiledir & "\" & shpfilename & ".lbs")
-                fileInfo_Lbs.CopyTo(shpfiledir & "\" & shpfilename & ".Lbs.Bak", True)
+                If fileInfo_Lbs.Exists Then fileInfo_Lbs.CopyTo(shpfiledir & "\" & shpfilename & ".Lbs.Bak", True)
 
                 ' Selection mode is set before the move form opens so shapes can be picked on the
                 ' map.
@@ -488,7 +488,7 @@ Partial Public Class frmMain
                     m_objShapefile = mapMain.GetObject(LayerHdl)
                     ' A layer counts as carrying view-centre columns only when field 10 is named
                     ' 視中心X. Columns 10 and 11 are then shifted along with the geometry.
-                    If m_objShapefile.Field(10).Name.ToString = "視中心X" Then
+                    If m_objShapefile.Field(10) IsNot Nothing AndAlso m_objShapefile.Field(10).Name.ToString = "視中心X" Then
                         chkEye = True
                     Else
                         chkEye = False
@@ -529,9 +529,9 @@ Partial Public Class frmMain
     ''' Shifts the stored view centre of one shape by the same distances as its points.
     ''' </summary>
     Private Sub EditEyeXY(ByVal ixShape As Integer, ByVal m_DistX As Double, ByVal m_DistY As Double)
-        ' "None" in columns 10 and 11 marks a shape without a view centre; such rows are left
+        ' "None" in column 10 or 11 marks a shape without a view centre; such rows are left
         ' unchanged.
-        If m_objShapefile.CellValue(10, ixShape) <> "None" Or m_objShapefile.CellValue(11, ixShape) <> "None" Then
+        If m_objShapefile.CellValue(10, ixShape) <> "None" And m_objShapefile.CellValue(11, ixShape) <> "None" Then
             Dim m_dblCenterX As Double = m_objShapefile.CellValue(10, ixShape)
             Dim m_dblCenterY As Double = m_objShapefile.CellValue(11, ixShape)
             ' This always subtracts, so the view centre follows the points only when m_dblDestinyX
@@ -613,9 +613,9 @@ Partial Public Class frmMain
                 Dim fileInfo_Dbf As New FileInfo(shpfiledir & "\" & shpfilename & ".dbf")
                 fileInfo_Dbf.CopyTo(shpfiledir & "\" & shpfilename & ".Dbf.Bak", True)
                 Dim fileInfo_Lbt As New FileInfo(shpfiledir & "\" & shpfilename & ".lbt")
-                fileInfo_Lbt.CopyTo(shpfiledir & "\" & shpfilename & ".Lbt.Bak", True)
+                If fileInfo_Lbt.Exists Then fileInfo_Lbt.CopyTo(shpfiledir & "\" & shpfilename & ".Lbt.Bak", True)
                 Dim fileInfo_Lbs As New FileInfo(shpfiledir & "\" & shpfilename & ".lbs")
-                fileInfo_Lbs.CopyTo(shpfiledir & "\" & shpfilename & ".Lbs.Bak", True)
+                If fileInfo_Lbs.Exists Then fileInfo_Lbs.CopyTo(shpfiledir & "\" & shpfilename & ".Lbs.Bak", True)
                 '----------備份完畢------------------------
                 frmRotateSHP.chkRotateShape = True
                 mapMain.CursorMode = tkCursorMode.cmSelection

@@ -69,7 +69,7 @@ Public Class frmMoveSHP
 
                     ' Only a layer whose column 10 is named 視中心X gets its columns 10 and 11
                     ' edited. Other layers have their geometry moved with no attribute changes.
-                    If m_objShapefile.Field(10).Name.ToString = "視中心X" Then
+                    If m_objShapefile.Field(10) IsNot Nothing AndAlso m_objShapefile.Field(10).Name.ToString = "視中心X" Then
                         VerHandle = True
                     Else
                         VerHandle = False
@@ -110,11 +110,11 @@ Public Class frmMoveSHP
 
     ''' <summary>
     ''' Moves the row's view-centre by the same amount as its shape and rounds to 3 decimals. Old X
-    ''' 100.25 with m_DistX 0.1 becomes "100.15". Rows where both cells are "None" are left as they
+    ''' 100.25 with m_DistX 0.1 becomes "100.15". Rows where either cell is "None" are left as they
     ''' are.
     ''' </summary>
     Private Sub EditEyeXY(ByVal ixShape As Integer, ByVal m_DistX As Double, ByVal m_DistY As Double)
-        If m_objShapefile.CellValue(10, ixShape) <> "None" Or m_objShapefile.CellValue(11, ixShape) <> "None" Then
+        If m_objShapefile.CellValue(10, ixShape) <> "None" And m_objShapefile.CellValue(11, ixShape) <> "None" Then
             Dim dblNewX As Double
             Dim dblNewY As Double
             Dim dblOldX As Double
@@ -172,13 +172,17 @@ Public Class frmMoveSHP
         Dim objShapefile As MapWinGIS.Shapefile = New MapWinGIS.Shapefile
         Dim sourceFileSHP, sourceFileSHX, sourceFileDBF, sourceFileLBT, sourceFileLBS As FileInfo
         layerNumber = frmMain.Legend1.SelectedLayer
-        objShapefile = CType(frmMain.mapMain.GetObject(layerNumber), MapWinGIS.Shapefile)
+        objShapefile = TryCast(frmMain.mapMain.GetObject(layerNumber), MapWinGIS.Shapefile)
+        If objShapefile Is Nothing Then
+            MsgBox("您尚未選取任何圖層或您所選定要平移的圖層無法被平移,請重新指定圖層!", 0 + 0, "錯誤")
+            Exit Sub
+        End If
         DIR = System.IO.Path.GetDirectoryName(objShapefile.Filename)
         TFile = System.IO.Path.GetFileNameWithoutExtension(objShapefile.Filename)
 
-        ' Each CopyTo overwrites the live file with its .Bak copy. A missing backup throws
-        ' FileNotFoundException out of this handler after the earlier copies have already been
-        ' made.
+        ' Each CopyTo overwrites the live file with its .Bak copy. A missing backup of the .shp,
+        ' .shx or .dbf throws FileNotFoundException out of this handler after the earlier copies
+        ' have already been made; .lbt and .lbs are restored when backed up.
         sourceFileSHP = New FileInfo(DIR & "\" & TFile & ".Shp.Bak")
         sourceFileSHP.CopyTo(DIR & "\" & TFile & ".shp", True)
 
@@ -189,10 +193,10 @@ Public Class frmMoveSHP
         sourceFileDBF.CopyTo(DIR & "\" & TFile & ".dbf", True)
 
         sourceFileLBT = New FileInfo(DIR & "\" & TFile & ".Lbt.Bak")
-        sourceFileLBT.CopyTo(DIR & "\" & TFile & ".lbt", True)
+        If sourceFileLBT.Exists Then sourceFileLBT.CopyTo(DIR & "\" & TFile & ".lbt", True)
 
         sourceFileLBS = New FileInfo(DIR & "\" & TFile & ".Lbs.Bak")
-        sourceFileLBS.CopyTo(DIR & "\" & TFile & ".lbs", True)
+        If sourceFileLBS.Exists Then sourceFileLBS.CopyTo(DIR & "\" & TFile & ".lbs", True)
 
 
         ' Drops the stale layer, then adds the restored .SHP again as a visible layer with its
@@ -252,8 +256,7 @@ Public Class frmMoveSHP
             strIDValue = m_objShapefile.CellValue(6, M)
 
             ' Writes one line per shape as eyeX,eyeY,0,label, e.g. "100.15,250.3,0,A1". The angle
-            ' is always 0, and showLabel splits on commas, so only the text before a comma in a
-            ' label is read back.
+            ' is always 0, and showLabel reads the label with its commas.
             strText = strText & strEyeX & "," & strEyeY & ",0," & YSTCTools.YSTCTools.Decrypt(strIDValue, "<ENCRYPTION_KEY>") & vbCrLf
 
         Next M
@@ -273,7 +276,7 @@ Public Class frmMoveSHP
         showLabel(LayerHdl, strSaveName)
 
 
-        ' showLabel always leaves labels hidden, so they are switched back on here.
+        ' The reloaded labels are shown.
         frmMain.mapMain.LayerLabelsVisible(LayerHdl) = True
         frmMain.ToolStripProgressBar1.Visible = False
     End Sub
@@ -400,7 +403,7 @@ Public Class frmMoveSHP
                     Exit While
                     '跳離迴圈
                 Else
-                    words = Split(ls, ",")
+                    words = Split(ls, ",", 4)
                     LBTEyeX = Val(words(0))
                     LBTEyeY = Val(words(1))
                     LBTAngle = Val(words(2))
@@ -448,9 +451,7 @@ Public Class frmMoveSHP
 
             frmMain.mapMain.UseLabelCollision(LayerHandle) = True
             frmMain.mapMain.LayerLabelsScale(LayerHandle) = False
-            ' Labels end up hidden whatever LBSType says, so callers that want them shown must set
-            ' this again afterwards.
-            frmMain.mapMain.LayerLabelsVisible(LayerHandle) = False
+            frmMain.mapMain.LayerLabelsVisible(LayerHandle) = (LBSType = 1)
         End If
         Return ""
     End Function

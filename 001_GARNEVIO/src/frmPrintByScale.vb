@@ -73,12 +73,14 @@ Public Class frmPrintByScale
         ev.Graphics.DrawString(tbPrintTitle.Text, myFontTitleStyle, myBrush, iTitleX, 40)
         '輸出時間
         ev.Graphics.DrawString(strPrintTime, myFontStyle, myBrush, paperWidth - 230, Y + intHeight + 10)
+        myFontStyle.Dispose() : myFontTitleStyle.Dispose() : myBrush.Dispose() : oPic.Dispose()
         ev.HasMorePages = False
     End Sub
 
     Private Sub btPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btPrintPreview.Click
         Try
             PrintDocument1.DefaultPageSettings = printpagesetting
+            RemoveHandler PrintDocument1.PrintPage, AddressOf PrintGraphic
             AddHandler PrintDocument1.PrintPage, AddressOf PrintGraphic
             PrintPreviewDialog1.Document = PrintDocument1
             PrintPreviewDialog1.Size = New System.Drawing.Size(800, 600)
@@ -115,12 +117,16 @@ Public Class frmPrintByScale
         dblYwscale = dblMapYmaxOLD - dblMapYminOLD
 
 
-        ' Printed map width in millimetres, taken from the printer's default page rather than from
-        ' printpagesetting. At scale 1000 and 184.7 mm, dblRange is 184.7 map units.
-        dblMapHeight = (PrintDocument1.PrinterSettings.DefaultPageSettings.Bounds.Width - 100) / 3.93695
+        ' Printed map width in millimetres, taken from the page set in page setup. At scale 1000
+        ' and 184.7 mm, dblRange is 184.7 map units.
+        dblMapHeight = (printpagesetting.Bounds.Width - 100) / 3.93695
         'dblMapHeight: dblYwscale = x:dblYdcScale
+        If Not tbScaleSet.Text = "" And Not IsNumeric(tbScaleSet.Text) Then
+            MsgBox("比例尺必須是數字!請重新輸入!", MsgBoxStyle.OkOnly, "錯誤")
+            Exit Sub
+        End If
         If Not tbScaleSet.Text = "" Then
-            ' Empty text leaves the view unchanged. Other text must convert to a whole number.
+            ' Empty text leaves the view unchanged. Other text is a number, rounded to a whole one.
             iScale = CInt(tbScaleSet.Text)
             dblRange = iScale * dblMapHeight / 1000
             ' The Y span is scaled by the same ratio so the aspect ratio is kept. Both branches

@@ -22,10 +22,6 @@ Public Class frmRotateSHP
             ' accepted them.
             Call RotateShape(RotateAngle, tbCentroidX.Text, tbCentroidY.Text)
         End If
-        ' btEnd rebuilds the label file only when Rotateclick is True and chkCancel is False, so a
-        ' new rotation cancels an earlier restore.
-        chkCancel = False
-        Rotateclick = True
     End Sub
 
     Private Sub btRightRotate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRightRotate.Click
@@ -36,8 +32,6 @@ Public Class frmRotateSHP
             ' Negating the angle gives a clockwise turn through Rotate1.
             Call RotateShape(RotateAngle * -1, tbCentroidX.Text, tbCentroidY.Text)
         End If
-        chkCancel = False
-        Rotateclick = True
 
     End Sub
 
@@ -50,7 +44,7 @@ Public Class frmRotateSHP
                 m_objShapefile = frmMain.mapMain.get_GetObject(LayerHdl)
                 ' A field 10 named 視中心X marks a layer that stores the view centre in columns 10
                 ' and 11. Only such layers have that point rotated as well.
-                If m_objShapefile.Field(10).Name.ToString = "視中心X" Then
+                If m_objShapefile.Field(10) IsNot Nothing AndAlso m_objShapefile.Field(10).Name.ToString = "視中心X" Then
                     chkCode = True
                 Else
                     chkCode = False
@@ -104,6 +98,10 @@ Public Class frmRotateSHP
                 End If
 
                 frmMain.mapMain.Redraw()
+                ' btEnd rebuilds the label file only when Rotateclick is True and chkCancel is
+                ' False, so a new rotation cancels an earlier restore.
+                chkCancel = False
+                Rotateclick = True
 
             Else
                 Throw New Exception("您所選定要平移的圖層無法被平移,請重新指定圖層!")
@@ -146,8 +144,8 @@ Public Class frmRotateSHP
         Dim mdfEyeX, mdfEyeY As Double
         Dim mdfOX, mdfOY As Double
 
-        ' "None" marks an unset view centre. The pair is skipped only when both cells hold "None".
-        If m_objShapefile.CellValue(10, ixShape) <> "None" Or m_objShapefile.CellValue(11, ixShape) <> "None" Then  '視中心X
+        ' "None" marks an unset view centre. The pair is skipped when either cell holds "None".
+        If m_objShapefile.CellValue(10, ixShape) <> "None" And m_objShapefile.CellValue(11, ixShape) <> "None" Then  '視中心X
             mdfOX = m_objShapefile.CellValue(10, ixShape)  '視中心X
             mdfOY = m_objShapefile.CellValue(11, ixShape)  '視中心Y
 
@@ -167,13 +165,17 @@ Public Class frmRotateSHP
         Dim shpath, shFileName As String
 
         intShp = frmMain.Legend1.SelectedLayer
-        objShapefile = CType(frmMain.mapMain.get_GetObject(intShp), MapWinGIS.Shapefile)
-
+        objShapefile = TryCast(frmMain.mapMain.get_GetObject(intShp), MapWinGIS.Shapefile)
+        If objShapefile Is Nothing Then
+            MsgBox("您尚未選取任何圖層或您所選定要平移的圖層無法被平移,請重新指定圖層!", vbOKOnly, "錯誤")
+            Exit Sub
+        End If
         shpath = Path.GetDirectoryName(objShapefile.Filename)
         shFileName = Path.GetFileNameWithoutExtension(objShapefile.Filename)
 
-        ' CopyTo overwrites the live file. If a backup is missing it throws, and any files already
-        ' copied stay restored.
+        ' CopyTo overwrites the live file. If a backup of the .shp, .shx or .dbf is missing it
+        ' throws, and any files already copied stay restored; .lbt and .lbs are restored when
+        ' backed up.
         Dim pathSHP As New FileInfo(shpath & "\" & shFileName & ".Shp.Bak")
         pathSHP.CopyTo(shpath & "\" & shFileName & ".shp", True)
 
@@ -186,10 +188,10 @@ Public Class frmRotateSHP
         pathDBF.CopyTo(shpath & "\" & shFileName & ".dbf", True)
 
         Dim pathLBT As New FileInfo(shpath & "\" & shFileName & ".Lbt.Bak")
-        pathLBT.CopyTo(shpath & "\" & shFileName & ".lbt", True)
+        If pathLBT.Exists Then pathLBT.CopyTo(shpath & "\" & shFileName & ".lbt", True)
 
         Dim pathLBS As New FileInfo(shpath & "\" & shFileName & ".Lbs.Bak")
-        pathLBS.CopyTo(shpath & "\" & shFileName & ".lbs", True)
+        If pathLBS.Exists Then pathLBS.CopyTo(shpath & "\" & shFileName & ".lbs", True)
 
         ' The layer is removed and added again so the map shows the restored files. LV 1 makes it
         ' visible with its labels.
@@ -345,11 +347,11 @@ Public Class frmRotateSHP
                 If Pat = "" Then
                     Exit While
                 Else
-                    Dim sp() As String = Split(Pat, ",")
+                    Dim sp() As String = Split(Pat, ",", 4)
                     X = Val(sp(0))
                     Y = Val(sp(1))
                     Angel = Val(sp(2))
-                    ' Text after a fourth comma is not kept.
+                    ' The text keeps any commas after the third.
                     LabelText = sp(3)
 
                     frmMain.mapMain.AddLabelEx(LayerHandle, LabelText, CInt(LbT4), X, Y, LbT7, Angel)
@@ -389,7 +391,7 @@ Public Class frmRotateSHP
 
             frmMain.mapMain.set_LayerLabelsScale(LayerHandle, False) '設為false表讓大小一致
 
-            frmMain.mapMain.set_LayerLabelsVisible(LayerHandle, False)
+            frmMain.mapMain.set_LayerLabelsVisible(LayerHandle, LbT1 = 1)
 
         End If
         Return ""

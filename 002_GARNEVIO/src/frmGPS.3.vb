@@ -24,7 +24,7 @@ Partial Public Class frmGPS
     Public GPSTrackXY As String
     Dim TrackIndex As Integer 'for GPTrackFile
     Dim draw_hand_track, draw_hand_track1 As Integer  'for track point
-    Dim track(99, 1) As Double
+    Dim track(99, 2) As Double
 
     Dim IndexArray(,) As String
     Dim IndexArrayLength As Integer
@@ -188,10 +188,8 @@ Partial Public Class frmGPS
         ' draw gps point with circle 
         '------------------------------
 
-        Dim ik As Integer
-        For ik = 0 To draw_hnd2
-            frmMain.mapMain.ClearDrawing(ik)
-        Next
+        ' Only the marker of the last fix is taken off; the track keeps its own drawings.
+        frmMain.mapMain.ClearDrawing(draw_hnd2)
         Dim GpsPointCircle As Integer = 10
         draw_hnd2 = frmMain.mapMain.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
         Label14.Text = draw_hnd2.ToString
@@ -296,6 +294,7 @@ Partial Public Class frmGPS
             q += 1
 
             draw_hand_track = frmMain.mapMain.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+            track(q - 1, 2) = draw_hand_track
 
             ' The first fix only seeds the segment start. No line is drawn until the second fix.
             If pointCount = 0 Then
@@ -312,20 +311,19 @@ Partial Public Class frmGPS
                 Else
                     Dim k As Integer
                     For k = 0 To 99
-                        ' Counts back 100 handles from the newest segment drawing. This assumes
-                        ' the last 100 segments sit on consecutive handles just below it.
-                        frmMain.mapMain.ClearDrawing(draw_hand_track - k)
+                        ' Clears the drawings of the last 100 segments, whose handles the track keeps.
+                        frmMain.mapMain.ClearDrawing(track(k, 2))
                     Next
                     draw_hand_track1 = frmMain.mapMain.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
                     Label15.Text = draw_hand_track1.ToString
                     Dim j As Integer
 
                     ' Rebuilds the batch as one drawing from the 100 stored points. When an
-                    ' earlier batch exists, the first line joins its last point (lastx, lasty)
-                    ' instead.
+                    ' earlier batch exists, a first line joins its last point (lastx, lasty).
                     For j = 0 To 98
                         If j = 0 And lastx <> 0 Then
                             frmMain.mapMain.DrawLineEx(draw_hand_track1, lastx, lasty, track(j, 0), track(j, 1), 3, RGB(255, 200, 0))
+                            frmMain.mapMain.DrawLineEx(draw_hand_track1, track(j, 0), track(j, 1), track(j + 1, 0), track(j + 1, 1), 3, RGB(255, 200, 0))
 
                         Else
                             frmMain.mapMain.DrawLineEx(draw_hand_track1, track(j, 0), track(j, 1), track(j + 1, 0), track(j + 1, 1), 3, RGB(255, 200, 0))

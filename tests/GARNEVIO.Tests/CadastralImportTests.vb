@@ -6,7 +6,7 @@ Public Class CadastralImportTests
 
     Private ReadOnly m_City As String = "測" & Guid.NewGuid().ToString("N").Substring(0, 5)
     Private ReadOnly m_Reference As String = Program.DataDir & "/References/Z.txt"
-    Private ReadOnly m_ErrorLog As String = Path.Combine(Environment.CurrentDirectory, "c:", "error.txt")
+    Private ReadOnly m_ErrorLog As String = Program.DataDir & "/error.txt"
 
     ' Parcel 1 is the square of points 1-4, parcel 2-1 the square of points 2, 5, 6, 3 east of it.
     Private Shared ReadOnly Points As New Dictionary(Of Integer, Double()) From {
@@ -18,7 +18,6 @@ Public Class CadastralImportTests
 
     Public Sub New()
         Directory.CreateDirectory(Path.GetDirectoryName(m_Reference))
-        Directory.CreateDirectory(Path.GetDirectoryName(m_ErrorLog))
         File.Delete(m_ErrorLog)
     End Sub
 
@@ -86,6 +85,14 @@ Public Class CadastralImportTests
         Dim onArc = ring.Where(Function(p) p(0) > 250000 And p(0) < 250050 And p(1) > 2700000 And p(1) < 2700050).ToArray()
         Assert.True(onArc.Length > 100)
         Assert.All(onArc, Sub(p) Assert.Equal(50, Math.Sqrt((p(0) - 250050) ^ 2 + (p(1) - 2700000) ^ 2), 2))
+
+        ' Arc point 12 has the x of the next point 13; the arc from 11 through 12 to 13 passes (250000, 2700050).
+        arcPoints = New Dictionary(Of Integer, Double()) From {{11, {250050, 2700100}}, {12, {250006.699, 2700075}}, {13, {250006.699, 2700025}}, {14, {250050, 2700000}}}
+        coa = Survey.Write(Folder, "ZA0014", arcPoints, {New SurveyParcel With {.Main = 4, .Points = {"11", "+12", "13", "14"}, .LabelX = 250030, .LabelY = 2700050}})
+        outDir = Import({Survey.ReferenceRow("ZA0014", m_City, "大安區", "學府", 0)}, coa)
+        ring = Vertices(Opened(outDir & "ZA0014-學府段.shp").Shape(0))
+        Assert.Contains(ring, Function(p) p(0) < 250001)
+        Assert.All(ring.Where(Function(p) p(0) < 250049), Sub(p) Assert.Equal(50, Math.Sqrt((p(0) - 250050) ^ 2 + (p(1) - 2700050) ^ 2), 1))
     End Sub
 
     <Fact>
@@ -119,6 +126,10 @@ Public Class CadastralImportTests
         Assert.Equal(4, Opened(outDir & "ZA0032-缺段.shp").Shape(0).numPoints)
         Assert.False(File.Exists(outDir & "ZA0033-壞段.shp"))
         Assert.True(LayerNamed("ZA0031-好段") >= 0 And LayerNamed("ZA0032-缺段") >= 0)
+
+        ' A row too short to read before the section's own row fails that file, and the log says so.
+        Import({"Z," & m_City, Survey.ReferenceRow("ZA0034", m_City, "大安區", "短", 0)}, Survey.Write(Folder, "ZA0034", Points, Parcels))
+        Assert.Contains("ZA0034.COA轉檔失敗!!地號1-0有問題!", File.ReadAllText(m_ErrorLog))
     End Sub
 
 End Class

@@ -66,6 +66,80 @@ Public Class EditLayerTests
         m_Layer = LayerNamed("A0001-學府段")
         Assert.Equal({250095.0, 2700010.0, 250145.0, 2700060.0}, Corner(1))
         Assert.Equal({"250045,2700060,0,1", "250145,2700060,0,2", "250245,2700060,0,3"}, LabelFile())
+        Assert.True(Ui.Run(Function() Main.mapMain.LayerLabelsVisible(m_Layer)))
+    End Sub
+
+    Private Function SavedBox() As Double()
+        Dim sf As New Shapefile
+        sf.Open(m_File)
+        Dim ext As Extents = sf.Shape(0).Extents
+        Return {Math.Round(ext.xMin, 6), Math.Round(ext.yMin, 6)}
+    End Function
+
+    <Fact>
+    Public Sub ALayerWithoutLabelFilesOrViewCentresIsMovedDraggedRotatedAndRestored()
+        m_File = TestData.Polygons(Path.Combine(Folder, "roads.shp"), 250000, 2700000, 1)
+        AddLayerFile(m_File)
+        Ui.Run(Sub()
+                   Main.MoveShapes.PerformClick()
+                   Dim form As GARNEVIO.frmMoveSHP = GARNEVIO.My.MyProject.Forms.frmMoveSHP
+                   form.RadioBtDistMove.Checked = True
+                   form.tbDist.Text = "5"
+                   form.btMoveRight.PerformClick()
+                   Assert.Equal({250005.0, 2700000.0}, SavedBox())
+                   form.btCancel.PerformClick()
+                   form.btEnd.PerformClick()
+               End Sub)
+        Assert.Equal({250000.0, 2700000.0}, SavedBox())
+
+        Dim x0, y0, x1, y1 As Double
+        Ui.Run(Sub()
+                   Main.MoveShapes.PerformClick()
+                   Main.mapMain.PixelToProj(100, 100, x0, y0)
+                   Main.mapMain.PixelToProj(160, 130, x1, y1)
+                   Mouse(Main.mapMain, "OnMouseDown", MouseButtons.Left, 100, 100)
+                   Mouse(Main.mapMain, "OnMouseMove", MouseButtons.Left, 160, 130)
+                   Mouse(Main.mapMain, "OnMouseUp", MouseButtons.Left, 160, 130)
+               End Sub)
+        Assert.Equal(Math.Round(250000 + x1 - x0, 6), SavedBox()(0))
+        Ui.Run(Sub()
+                   GARNEVIO.My.MyProject.Forms.frmMoveSHP.btCancel.PerformClick()
+                   GARNEVIO.My.MyProject.Forms.frmMoveSHP.btEnd.PerformClick()
+               End Sub)
+
+        ' A rotation with a bad angle saves no labels; a quarter turn is undone by restore.
+        Dim form2 As GARNEVIO.frmRotateSHP = Nothing
+        Dim roads As Integer = LayerNamed("roads")
+        Ui.Run(Sub()
+                   Main.Legend1.SelectedLayer = roads
+                   Main.RotateShapes.PerformClick()
+                   form2 = GARNEVIO.My.MyProject.Forms.frmRotateSHP
+                   form2.tbRotateAngle.Text = "x"
+                   form2.btLeftRotate.PerformClick()
+                   form2.btEnd.PerformClick()
+               End Sub)
+        Assert.False(File.Exists(Path.ChangeExtension(m_File, ".lbt")))
+        Dim cx, cy As Double
+        Ui.Run(Sub()
+                   Main.RotateShapes.PerformClick()
+                   form2 = GARNEVIO.My.MyProject.Forms.frmRotateSHP
+               End Sub)
+        ClickMap(200, 200)
+        Ui.Run(Sub()
+                   Main.mapMain.PixelToProj(200, 200, cx, cy)
+                   form2.tbRotateAngle.Text = "90"
+                   form2.btLeftRotate.PerformClick()
+               End Sub)
+        Dim turned() As Double = SavedBox()
+        Assert.Equal(cx - (2700040 - cy), turned(0), 3)
+        Ui.Run(Sub()
+                   form2.btrestore.PerformClick()
+                   Main.Legend1.SelectedLayer = -1
+                   form2.btrestore.PerformClick()
+                   form2.btEnd.PerformClick()
+               End Sub)
+        Assert.Equal({250000.0, 2700000.0}, SavedBox())
+        Assert.Equal({"錯誤: 您尚未設定旋轉軸心或旋轉角度,或輸入格式錯誤,請重新設定!", "錯誤: 您尚未選取任何圖層或您所選定要平移的圖層無法被平移,請重新指定圖層!"}, Ui.Messages.ToArray())
     End Sub
 
     <Fact>
@@ -159,6 +233,7 @@ Public Class EditLayerTests
         Ui.Run(Sub() form.btrestore.PerformClick())
         m_Layer = LayerNamed("A0001-學府段")
         Assert.Equal({250000.0, 2700000.0, 250050.0, 2700050.0}, Corner(0))
+        Assert.True(Ui.Run(Function() Main.mapMain.LayerLabelsVisible(m_Layer)))
 
         Ui.Run(Sub()
                    form.tbRotateAngle.Text = "90"
@@ -275,10 +350,11 @@ Public Class EditLayerTests
                        f.Button1.PerformClick()
                    End Sub)
             sf.Open(layerFile)
-            Assert.Equal("樹高", sf.Field(3).Name)
-            Assert.Equal(FieldType.DOUBLE_FIELD, sf.Field(3).Type)
-            Assert.Equal(2, sf.Field(3).Precision)
+            Assert.Equal("樹高", sf.Field(7).Name)
+            Assert.Equal(FieldType.DOUBLE_FIELD, sf.Field(7).Type)
+            Assert.Equal(2, sf.Field(7).Precision)
             Assert.Equal(8, sf.NumFields)
+            Assert.True(LayerNamed(name) >= 0)
         Finally
             For Each ext As String In {".shp", ".shx", ".dbf"}
                 File.Delete(Path.ChangeExtension(layerFile, ext))

@@ -17,13 +17,15 @@ Public Class FileMenuTests
         Ui.Run(Sub() Main.IconAddSHP.PerformClick())
         Dim hidden As Integer = LayerNamed("Roads")
         Ui.Run(Sub() Main.mapMain.LayerVisible(hidden) = False)
-        Dim saveAs As String = Path.Combine(Folder, "work.prj"), saved As String = Path.Combine(Folder, "again.prj")
+        Dim saveAs As String = Path.Combine(Folder, "work.prj")
         Ui.WhenFileDialog(saveAs)
         Ui.Run(Sub() Main.MenuSaveAs.PerformClick())
-        Ui.WhenFileDialog(saved)
+        Dim saved As String = File.ReadAllText(saveAs)
+        ' Save goes to the file of the last Save As without asking.
+        File.Delete(saveAs)
         Ui.Run(Sub() Main.IconSaveProj.PerformClick())
-        Assert.Contains("注意: 專案不存在,請重新命名專案!", Ui.Messages)
-        Assert.Equal(File.ReadAllText(saveAs), File.ReadAllText(saved))
+        Assert.DoesNotContain("注意: 專案不存在,請重新命名專案!", Ui.Messages)
+        Assert.Equal(saved, File.ReadAllText(saveAs))
         Assert.Equal({"2", "<Group Name 0 1>航照圖", "<Group Name 1 1>其它參考地圖", "0  0," & roads, "<Group Name 2 1>地籍圖", "1  1," & landMap, ""}, File.ReadAllLines(saveAs))
 
         Ui.Run(Sub() Main.IconCrateProj.PerformClick())
@@ -39,16 +41,21 @@ Public Class FileMenuTests
                    Assert.True(Main.mapMain.LayerVisible(lm))
                    Assert.False(Main.mapMain.LayerVisible(rd))
                    Assert.Equal({"1", "2", "3"}, Main.mapMain.LayerList(lm).Labels.Select(Function(l) l.Text).Distinct().ToArray())
+                   Assert.True(Main.mapMain.LayerLabelsVisible(lm))
                End Sub)
 
         ' A project saved again now goes to its file without asking.
+        File.Delete(saveAs)
         Ui.Run(Sub() Main.MenuSaveProject.PerformClick())
-        Assert.Equal(File.ReadAllText(saved), File.ReadAllText(saveAs))
+        Assert.Equal(saved, File.ReadAllText(saveAs))
 
+        ' Cancelling the open dialog leaves the map and the project as they are.
         Ui.WhenFileDialog()
         Ui.Run(Sub() Main.IconOpenProj.PerformClick())
-        Assert.Empty(GroupNames())
-        Assert.Equal(0, Ui.Run(Function() Main.Legend1.Layers.Count))
+        Assert.Equal({"航照圖", "其它參考地圖", "地籍圖"}, GroupNames())
+        Assert.Equal(2, Ui.Run(Function() Main.Legend1.Layers.Count))
+        Ui.Run(Sub() Main.MenuSaveProject.PerformClick())
+        Assert.Equal(saved, File.ReadAllText(saveAs))
     End Sub
 
     <Fact>

@@ -77,11 +77,26 @@ Public Class ImportMenuTests
     <Fact>
     Public Sub GpsTracksAreListedAddedAsTheTrackLineAndDeleted()
         Dim trip As String = "t" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim trackFile As String = Program.DataDir & "/GPSTrack/" & trip & ".trk"
-        Directory.CreateDirectory(Program.DataDir & "/GPSTrack")
+        ' A data folder whose name is longer than the usual one.
+        Ui.Run(Sub() Main.DataDir = Folder)
+        Dim trackFile As String = Folder & "/GPSTrack/" & trip & ".trk"
+        Directory.CreateDirectory(Folder & "/GPSTrack")
         File.WriteAllLines(trackFile, {"1,2700000,250000", "2,2700010,250020", "3,2700030,250025"})
-        m_Made.Add(trackFile)
         Dim form As GARNEVIO.frmAddGPSTracks = Nothing
+        ' The earlier track is taken off the map when it is added again, after a layer below it was removed.
+        Ui.WhenFileDialog(TestData.Polygons(Path.Combine(Folder, "roads.shp"), 250000, 2700000), TestData.Polygons(Path.Combine(Folder, "wells.shp"), 250000, 2700000))
+        Ui.Run(Sub() Main.IconAddSHP.PerformClick())
+        Ui.Run(Sub()
+                   Main.AddGPSTracks.PerformClick()
+                   form = GARNEVIO.My.MyProject.Forms.frmAddGPSTracks
+                   form.lbGPSTracks.SelectedItem = trip
+                   form.btAdd.PerformClick()
+               End Sub)
+        Dim roads As Integer = LayerNamed("roads")
+        Ui.Run(Sub()
+                   Main.Legend1.SelectedLayer = roads
+                   Main.removeLayer.PerformClick()
+               End Sub)
         Ui.Run(Sub()
                    Main.AddGPSTracks.PerformClick()
                    form = GARNEVIO.My.MyProject.Forms.frmAddGPSTracks
@@ -99,6 +114,7 @@ Public Class ImportMenuTests
                    Assert.Equal({2700030.0, 2700010.0, 2700000.0}, Enumerable.Range(0, 3).Select(Function(i) sf.Shape(0).Point(i).y).ToArray())
                    Assert.Equal(1, Main.Legend1.Layers.GroupOf(layer))
                    Assert.Equal(Color.Red.ToArgb(), CType(Main.mapMain.ShapeLayerLineColor(layer), Color).ToArgb())
+                   Assert.Equal(1, Enumerable.Range(0, 100).Count(Function(h) Main.mapMain.LayerName(h) = "gpstrack"))
                End Sub)
         Ui.WhenMessage(DialogResult.OK)
         Ui.Run(Sub() form.btDelete.PerformClick())

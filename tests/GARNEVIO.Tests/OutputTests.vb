@@ -15,7 +15,11 @@ Public Class OutputTests
         Ui.Run(Sub() Main.OpenAttributeData.PerformClick())
         Assert.Equal({"注意!: 目前尚未匯入任何圖層!"}, Ui.Messages.ToArray())
 
-        AddLayer(TestData.Polygons(Path.Combine(Folder, "wells.shp"), 250000, 2700000, 2))
+        Dim wells As New MapWinGIS.Shapefile
+        wells.Open(TestData.Polygons(Path.Combine(Folder, "wells.shp"), 250000, 2700000, 2))
+        wells.EditCellValue(0, 0, "a,""b""")
+        wells.StopEditingTable(True)
+        AddLayer(wells.Filename)
         Dim csv As String = Path.Combine(Folder, "wells.csv")
         Dim shown()() As String = Nothing
         Ui.WhenFileDialog(csv)
@@ -25,9 +29,20 @@ Public Class OutputTests
                                                            f.mnExitFrm.PerformClick()
                                                        End Sub)
         Ui.Run(Sub() Main.OpenAttributeData.PerformClick())
-        Assert.Equal({New String() {"p0"}, New String() {"p1"}}, shown)
-        Assert.Equal({",p0", ",p1"}, File.ReadAllLines(csv).Where(Function(l) l <> "").ToArray())
+        Assert.Equal({New String() {"a,""b"""}, New String() {"p1"}}, shown)
+        Assert.Equal({"""a,""""b""""""", """p1"""}, File.ReadAllLines(csv).Where(Function(l) l <> "").ToArray())
         Assert.Contains(Ui.Messages, Function(m) m.EndsWith(": 已將資料匯出至" & csv))
+
+        ' A layer without rows exports an empty file.
+        AddLayer(TestData.Polygons(Path.Combine(Folder, "empty.shp"), 250000, 2700000, 0))
+        Dim none As String = Path.Combine(Folder, "empty.csv")
+        Ui.WhenFileDialog(none)
+        Ui.WhenShown(Of GARNEVIO.frmLayerDataGridView)(Sub(f)
+                                                           f.mnExportToExcel.PerformClick()
+                                                           f.mnExitFrm.PerformClick()
+                                                       End Sub)
+        Ui.Run(Sub() Main.OpenAttributeData.PerformClick())
+        Assert.Equal("", File.ReadAllText(none).Trim())
     End Sub
 
     <Fact>
@@ -98,7 +113,15 @@ Public Class OutputTests
         Dim pageWidth As Integer
         Dim previewed As Boolean
         Ui.WhenShown(Of GARNEVIO.frmPrintByScale)(Sub(f)
-                                                      pageWidth = f.PrintDocument1.PrinterSettings.DefaultPageSettings.Bounds.Width
+                                                      ' The page is turned in page setup, so its width is that of a turned page.
+                                                      pageWidth = New PageSettings(f.PrintDocument1.PrinterSettings) With {.Landscape = True}.Bounds.Width
+                                                      Ui.WhenDialog(Of PageSetupDialog)(Sub(d, s)
+                                                                                            Ui.Field(Of RadioButton)(d, "radio_landscape").Checked = True
+                                                                                            Ui.Field(Of Button)(d, "button_ok").PerformClick()
+                                                                                        End Sub)
+                                                      f.btPrinterSet.PerformClick()
+                                                      f.tbScaleSet.Text = "一千"
+                                                      f.btScaleSet.PerformClick()
                                                       f.tbScaleSet.Text = "1000"
                                                       f.btScaleSet.PerformClick()
                                                       Ui.WhenShown(Of PrintPreviewDialog)(Sub(p)
@@ -111,10 +134,11 @@ Public Class OutputTests
                                                   End Sub)
         Ui.Run(Sub() Main.PrintByScale.PerformClick())
         Dim after() As Double = MapBox()
-        Assert.Equal(1000 * (pageWidth - 100) / 3.93695 / 1000, after(2) - after(0), 6)
+        ' Page setup rounds the margins through millimetres, so the page may come out a few hundredths of an inch wider.
+        Assert.InRange(after(2) - after(0), (pageWidth - 100) / 3.93695 - 2, (pageWidth - 100) / 3.93695 + 2)
         Assert.Equal((before(0) + before(2)) / 2, (after(0) + after(2)) / 2, 6)
         Assert.True(previewed)
-        Assert.Empty(Ui.Messages)
+        Assert.Equal({"錯誤: 比例尺必須是數字!請重新輸入!"}, Ui.Messages.ToArray())
     End Sub
 
     <Fact>

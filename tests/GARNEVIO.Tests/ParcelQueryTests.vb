@@ -83,11 +83,20 @@ Public Class ParcelQueryTests
 
     <Fact>
     Public Sub AValueOfAFieldIsFoundZoomedToAndListed()
-        Ui.WhenFileDialog(TestData.Polygons(Path.Combine(Folder, "wells.shp"), 250000, 2700000, 3))
+        ' A second field, 深度, is empty for the second well.
+        Dim wells As New MapWinGIS.Shapefile
+        wells.Open(TestData.Polygons(Path.Combine(Folder, "wells.shp"), 250000, 2700000, 3))
+        wells.EditInsertField(New MapWinGIS.Field With {.Name = "深度", .Type = MapWinGIS.FieldType.INTEGER_FIELD, .Width = 5}, 1)
+        wells.EditCellValue(1, 0, 5)
+        wells.EditCellValue(1, 2, 7)
+        wells.StopEditingTable(True)
+        Ui.WhenFileDialog(wells.Filename)
         Ui.Run(Sub() Main.IconAddSHP.PerformClick())
         Dim layer As Integer = LayerNamed("wells")
-        Dim values() As String = Nothing
+        Dim values(), depths() As String
         Ui.WhenShown(Of GARNEVIO.frmIdentifierByField)(Sub(f)
+                                                           f.cbSelectedField.SelectedIndex = 1
+                                                           depths = f.cbSelectedData.Items.Cast(Of String).ToArray()
                                                            f.cbSelectedField.SelectedIndex = 0
                                                            values = f.cbSelectedData.Items.Cast(Of String).ToArray()
                                                            f.cbSelectedData.SelectedIndex = 2
@@ -96,6 +105,7 @@ Public Class ParcelQueryTests
                                                        End Sub)
         Ui.Run(Sub() Main.IconIdentifyByField.PerformClick())
         Assert.Equal({"p0", "p1", "p2"}, values)
+        Assert.Equal({"5", "", "7"}, depths)
         Assert.Equal("p2", Results()("名稱"))
         Assert.Equal(Color.FromArgb(255, 10, 10).ToArgb(), LineColor(layer, 2).ToArgb())
         Assert.True(MapBox()(0) > 250050)

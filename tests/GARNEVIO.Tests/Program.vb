@@ -50,6 +50,8 @@ Public NotInheritable Class Program
 
     Public Shared Function Start() As GARNEVIO.frmMain
         Directory.CreateDirectory(DataDir)
+        ' Mono's file dialog refuses a typed name while the folder it last showed, the desktop, is missing.
+        Directory.CreateDirectory(Path.Combine(Environment.GetEnvironmentVariable("HOME"), "Desktop"))
         Ui.Reset()
         Return Ui.Run(Function()
                           Dim forms As Object = GARNEVIO.My.MyProject.Forms
