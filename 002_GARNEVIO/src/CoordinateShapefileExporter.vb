@@ -262,7 +262,7 @@ Module CoordinateShapefileExporter
 
         ' Calulate Latitude and Longitute
         Dim eP2 As Double = (e * b / a) ^ 2
-        Dim c1 As Double = (eP2 * Math.Cos(fp)) ^ 2
+        Dim c1 As Double = eP2 * Math.Cos(fp) ^ 2
         Dim T1 As Double = Math.Tan(fp) ^ 2
 
         Dim R1 As Double = b * (1 - e ^ 2) / (1 - e ^ 2 * Math.Sin(fp) ^ 2) ^ 1.5

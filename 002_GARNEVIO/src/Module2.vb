@@ -68,6 +68,7 @@ Module Module2
 
         Next
         CloseKMLFile(sw)
+        oShapefile.Close()
         ' After a full loop, i equals NumShapes. If the loop exited at the first shape, i is
         ' 0.
         Debug.Print("Processed " & i & " Shapes and converted " & iSuccess & " to KML.")
@@ -245,7 +246,7 @@ Module Module2
         ' corrected from it.
         Dim fp As Double = u + j1 * Math.Sin(2 * u) + j2 * Math.Sin(4 * u) + j3 * Math.Sin(6 * u) + j4 * Math.Sin(8 * u) ' (7)
         Dim ep2 As Double = (ee * 6378137 / 6356752.314245) ^ 2 ' e'^2 = (ea/b)^2 = ee^2 / 1- ee^2
-        Dim C1 As Double = (ep2 * Math.Cos(fp)) ^ 2  ' (8)
+        Dim C1 As Double = ep2 * Math.Cos(fp) ^ 2  ' (8)
         Dim T1 As Double = (Math.Tan(fp)) ^ 2 ' (9)
         Dim R1 As Double = 6378137 * (1 - ee ^ 2) / ((1 - ee ^ 2 * (Math.Sin(fp)) ^ 2) ^ 1.5) ' (10)
         Dim N1 As Double = 6378137 / ((1 - ee ^ 2 * (Math.Sin(fp)) ^ 2) ^ 0.5) ' (11)

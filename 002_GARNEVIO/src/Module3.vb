@@ -71,6 +71,7 @@ Module Module3
         FileClose(21)
         ' 寫出結尾標記
         CloseKMLFile(oWrite)
+        sf.Close()
 
         Debug.Print("Processed " & ShapeCount & " Shapes and converted " & ConvertCount & " to KML.")
 
@@ -246,7 +247,7 @@ Module Module3
 
         Dim e2 = (a * e / b) ^ 2
 
-        Dim C1 = (e2 * Math.Cos(fp)) ^ 2
+        Dim C1 = e2 * Math.Cos(fp) ^ 2
         Dim T1 = Math.Tan(fp) ^ 2
         Dim R1 = a * (1 - e ^ 2) / ((1 - e ^ 2 * Math.Sin(fp) ^ 2) ^ (3 / 2))
 

@@ -40,7 +40,7 @@ Partial Public Class frmGPS
                             ' Each piece split on "$" is one NMEA sentence without its leading
                             ' "$". ReadExisting returns only what is buffered, so the first and
                             ' last pieces can be partial sentences.
-                            For i = 0 To GPS.Length
+                            For i = 0 To GPS.Length - 1
                                 GGA = GPS(i)
                                 Dim GGAdata() As String = GGA.Split(",")
                                 If GGAdata(0) = "GPGSA" Then
@@ -73,11 +73,11 @@ Partial Public Class frmGPS
                                     Try
                                         Dim TotalofStatus As String = GGAdata(1).ToString
                                         Dim CurrentStatus As String = GGAdata(3).ToString
-                                        ' The GSV satellite count mod 4 gives the number of
-                                        ' satellites in the last message of the group. For
-                                        ' example, 10 satellites come in 3 messages of 4, 4 and 2,
-                                        ' so y is 2.
-                                        Dim y As Integer = Val(CurrentStatus) Mod 4
+                                        ' The number of satellites in the last message of the
+                                        ' group. For example, 10 satellites come in 3 messages of
+                                        ' 4, 4 and 2, so y is 2; 8 come in 2 messages of 4, so y
+                                        ' is 4.
+                                        Dim y As Integer = (Val(CurrentStatus) - 1) Mod 4 + 1
                                         ' The whole GSV group is parsed once, starting at the
                                         ' first GSV sentence found. The messages are assumed to
                                         ' follow it in GPS. AllGPS stays non-empty until it is
@@ -279,6 +279,11 @@ Partial Public Class frmGPS
     ''' picked in cbGPSmode. An unrecognized choice falls back to High accuracy and 1 m.
     ''' </summary>
     Sub GetLocationEvent()
+        ' The watcher of an earlier call is stopped and unhooked before it is replaced.
+        If watcher IsNot Nothing Then
+            watcher.Stop()
+            RemoveHandler watcher.StatusChanged, AddressOf watcher_StatusChanged
+        End If
         If cbGPSmode.SelectedItem = "預設" Then
             watcher = New GeoCoordinateWatcher(GeoPositionAccuracy.Default)
             watcher.MovementThreshold = 1

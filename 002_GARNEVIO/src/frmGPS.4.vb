@@ -263,7 +263,7 @@ Partial Public Class frmGPS
                 Dim py As Integer = Fix(centerY - rr * Cos(azimuth * PI / 180))
 
                 gr1.DrawEllipse(pn2, px, py, 4, 4)
-                gr1.DrawString(satid, Font_, New SolidBrush(Color.Red), New Drawing.Point(px - 6, py + 6))
+                gr1.DrawString(satid, Font_, Brushes.Red, New Drawing.Point(px - 6, py + 6))
 
                 '畫信號強度
                 Dim bbX As Integer = Fix(bbWid * i) + 2
@@ -281,6 +281,7 @@ Partial Public Class frmGPS
         Next
         gr1.Dispose()
         gr2.Dispose()
+        pn.Dispose() : pn2.Dispose() : Font_.Dispose() : Font2_.Dispose()
         Application.DoEvents()
     End Sub
 
@@ -291,9 +292,7 @@ Partial Public Class frmGPS
             Dim cDir As String = ""
             Dim MapCountry() As String = Directory.GetDirectories(frmMain.DataDir & "\LandMap\" & cCity & "\")
             For Each cDir In MapCountry
-                ' Removing 20 plus the city length strips the path prefix only when DataDir is 10
-                ' characters long.
-                cbCountry.Items.Add(cDir.Remove(0, 20 + cCity.Length))
+                cbCountry.Items.Add(Path.GetFileName(cDir))
             Next
 
         Catch ex As Exception
@@ -309,9 +308,8 @@ Partial Public Class frmGPS
             Dim cDir As String = ""
             Dim MapCountry() As String = Directory.GetFiles(frmMain.DataDir & "\LandMap\" & cbCity.SelectedItem.ToString & "\" & cCity & "\", "*.shp")
             For Each cDir In MapCountry
-                ' The extra 1 covers the separator after the county name; the next line drops
-                ' ".shp".
-                Dim KCC As String = cDir.Remove(0, 20 + cbCity.SelectedItem.ToString.Length + cCity.Length + 1)
+                ' The file's name; the next line drops ".shp".
+                Dim KCC As String = Path.GetFileName(cDir)
                 Dim KCCtxt As String = KCC.Remove(KCC.Length - 4, 4)
                 cbSectionName.Items.Add(KCCtxt)
             Next

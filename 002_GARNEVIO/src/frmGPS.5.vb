@@ -148,9 +148,9 @@ Partial Public Class frmGPS
                     Dim ss As String = Decrypt(ID, "<ENCRYPTION_KEY>")
                     'Shp地號加密處理
                     Dim x, y As Double
-                    ' A "None" coordinate in column 10 falls back to the shape's centroid, so
+                    ' A "None" coordinate in column 10 or 11 falls back to the shape's centroid, so
                     ' every cache line still gets an x and y.
-                    If shpfile.CellValue(10, i) = "None" Or shpfile.CellValue(10, i) = "None" Then
+                    If shpfile.CellValue(10, i) = "None" Or shpfile.CellValue(11, i) = "None" Then
                         x = shpfile.Shape(i).Centroid.x
                         y = shpfile.Shape(i).Centroid.y
                     Else
@@ -224,6 +224,7 @@ Partial Public Class frmGPS
             End Try
             cbLandID.DropDownHeight = 300
         Catch ex As Exception
+            MsgBox(ex.Message, , "地號載入錯誤")
         End Try
 
     End Sub
@@ -243,7 +244,7 @@ Partial Public Class frmGPS
     Private Sub cbLandID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbLandID.SelectedIndexChanged
         Dim LayerNumByGroup As Integer = frmMain.Legend1.Groups(2).LayerCount
         Dim LayerHandle As Integer
-        For i As Integer = 1 To LayerNumByGroup
+        For i As Integer = 0 To LayerNumByGroup - 1
             If cbSectionName.Text = frmMain.Legend1.Map.LayerName(frmMain.Legend1.Groups(2).LayerHandle(i)) Then
                 LayerHandle = i
                 Exit For

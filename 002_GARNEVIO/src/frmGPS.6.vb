@@ -21,6 +21,7 @@ Partial Public Class frmGPS
             If System.IO.File.Exists(flPath + ".shp") = True Then
 
                 Try
+                    chkGPSPointIn = False
                     For k As Integer = 0 To frmMain.Legend1.Layers.Count - 1
                         If frmMain.Legend1.Map.LayerName(k) = "GPSPoints" Then
                             chkGPSPointIn = True
@@ -33,7 +34,7 @@ Partial Public Class frmGPS
                     AddShapeFileMap(flPath + ".shp", 1)
                     Dim indexMap As Integer = frmMain.Legend1.SelectedLayer
                     Dim shapefile1 As MapWinGIS.Shapefile = frmMain.mapMain.get_GetObject(indexMap)
-                    Dim shapeindex As Integer = shapefile1.NumShapes + 1
+                    Dim shapeindex As Integer = shapefile1.NumShapes
                     AddGPSPoint(flPath, "GPSPoints", shapeindex, GPSx, GPSy)
 
                     frmMain.showLabel(indexMap, flPath + ".shp")
@@ -46,7 +47,7 @@ Partial Public Class frmGPS
                     Next
                     frmMain.Legend1.SelectedLayer = s
                     Dim shapefile2 As MapWinGIS.Shapefile = frmMain.mapMain.get_GetObject(s)
-                    Dim shapeindex As Integer = shapefile2.NumShapes + 1
+                    Dim shapeindex As Integer = shapefile2.NumShapes
                     AddGPSPoint(flPath, "GPSPoints", shapeindex, GPSx, GPSy)
                     frmMain.showLabel(s, flPath + ".shp")
                 End If
@@ -330,7 +331,7 @@ Partial Public Class frmGPS
             cbSelectID.DropDownStyle = ComboBoxStyle.DropDownList
             Dim Cadastral As Integer = 0
             Dim boolCadastralid As Boolean = False
-            For k As Integer = 0 To frmMain.Legend1.Layers.Count
+            For k As Integer = 0 To frmMain.Legend1.Layers.Count - 1
                 If (frmMain.Legend1.Map.LayerName(k) = "勘察計畫") Then
                     boolCadastralid = True
                     Cadastral = k
@@ -339,6 +340,7 @@ Partial Public Class frmGPS
             Next
             If boolCadastralid = False Then
                 frmMain.AddShapeFile(frmMain.DataDir + "\GPSTrack\Layers\勘察計畫.shp", 1)
+                Cadastral = frmMain.Legend1.SelectedLayer
             End If
             GBbyLandID.Visible = False
             GBbyField.Visible = True

@@ -25,12 +25,15 @@ Partial Public Class frmGPS
             ' gives 9600.
             BaudRate = CInt(Val(cbBaudRate.SelectedItem.ToString))
         Catch ex As Exception
-            ' If saving fails, 4800 is written and used instead.
-            FileClose(11)
-            FileOpen(11, txtPath, OpenMode.Output)
-            PrintLine(11, "4800")
+            ' If saving fails, 4800 is used instead, and written when the file takes it.
             FileClose(11)
             BaudRate = 4800
+            Try
+                FileOpen(11, txtPath, OpenMode.Output)
+                PrintLine(11, "4800")
+            Catch
+            End Try
+            FileClose(11)
         End Try
     End Sub
 

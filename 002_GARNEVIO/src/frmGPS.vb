@@ -172,9 +172,8 @@ Partial Public Class frmGPS
 
         DirectoryList = Directory.GetDirectories(frmMain.DataDir & "\LandMap\")
         For Each LandMapFolders In DirectoryList
-            ' Drops the first 19 characters of each full directory path. Only the folder name
-            ' remains when DataDir plus "\LandMap\" is exactly 19 characters long.
-            cbCity.Items.Add(LandMapFolders.Remove(0, 19))
+            ' Each city folder's name is listed once, however often the mode is switched.
+            If Not cbCity.Items.Contains(Path.GetFileName(LandMapFolders)) Then cbCity.Items.Add(Path.GetFileName(LandMapFolders))
         Next
         Label5.Enabled = True
         cbCity.Enabled = True
@@ -296,12 +295,11 @@ Partial Public Class frmGPS
         cbSelectID.BeginUpdate()
 
         For OtherMapshp = 0 To OtherShp.NumShapes - 1
-            cbSelectID.Items.Add(OtherShp.CellValue(mapfield, OtherMapshp))
+            cbSelectID.Items.Add("" & OtherShp.CellValue(mapfield, OtherMapshp))
         Next
         cbSelectID.EndUpdate()
-        ' Selecting the first record navigates to it at once. A layer with no shapes makes this
-        ' throw, as there is no index 0.
-        cbSelectID.SelectedIndex = 0
+        ' Selecting the first record navigates to it at once; a layer with no shapes lists none.
+        If cbSelectID.Items.Count > 0 Then cbSelectID.SelectedIndex = 0
         cbSelectID.DropDownHeight = 300
 
     End Sub
@@ -322,27 +320,27 @@ Partial Public Class frmGPS
         ' If no row matches, sid and lid stay 0 and the first shape becomes the target.
         Dim sid As Integer, lid As Integer
         If RBbyFoundPt.Checked Then
-            ' The loop index is passed as the layer handle to LayerName, GetObject and
+            ' The handle of the layer at each place on the map goes to LayerName, GetObject and
             ' ZoomToShape.
             For CLyrIdx2 = 0 To frmMain.Legend1.Layers.Count - 1
                 ' With an empty group 1 the search stops and OtherShp keeps the layer set earlier.
                 If frmMain.Legend1.Groups(1).LayerCount < 1 Then Exit For
-                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(CLyrIdx2)
+                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
 
                 If TestLayerName = "勘察計畫" Then
-                    OtherShp = frmMain.mapMain.GetObject(CLyrIdx2)
-                    lid = CLyrIdx2
+                    OtherShp = frmMain.mapMain.GetObject(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
+                    lid = frmMain.mapMain.get_LayerHandle(CLyrIdx2)
                     Exit For
                 End If
             Next
         Else
             For CLyrIdx2 = 0 To frmMain.Legend1.Layers.Count - 1
                 If frmMain.Legend1.Groups(1).LayerCount < 1 Then Exit For
-                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(CLyrIdx2)
+                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
 
                 If TestLayerName = cbSelectLayer.SelectedItem.ToString Then
-                    OtherShp = frmMain.mapMain.GetObject(CLyrIdx2)
-                    lid = CLyrIdx2
+                    OtherShp = frmMain.mapMain.GetObject(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
+                    lid = frmMain.mapMain.get_LayerHandle(CLyrIdx2)
                     Exit For
                 End If
             Next

@@ -124,7 +124,8 @@ Public Class GpsTests
                    Ui.WaitFor(Function() ArrowPointsTo(30), 10)
                    Assert.True(ArrowPointsTo(30))
                    Assert.Contains("$GPRMC,123519,A,2501.8000,N", Main.TextBox1.Text)
-                   Assert.Equal({4S, 5S, 9S, 12S, 24S, 25S}, DirectCast(gps.GetType().GetField("_oldSatsID", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(gps), Short()).Take(6).ToArray())
+                   ' Eight satellites come in two full messages of four.
+                   Assert.Equal({4S, 5S, 9S, 12S, 24S, 25S, 28S, 30S}, DirectCast(gps.GetType().GetField("_oldSatsID", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(gps), Short()).Take(8).ToArray())
                    Assert.True(gps.btnGpsPointSave.Enabled)
                End Sub)
         Dim here() As Double = Twd97()
@@ -145,8 +146,8 @@ Public Class GpsTests
         Dim sentences As String = Path.Combine(Folder, "fix.nmea")
         File.WriteAllLines(sentences, {"$GPGGA,123519,2501.8000,N,12133.8700,E,1,08,0.9,45.6,M,17.0,M,,*47",
                                        "$GPGSA,A,3,04,05,,09,12,,,24,,,,,2.50,1.30,2.10*39",
-                                       "$GPGSV,2,1,06,04,45,120,40,05,30,200,35,09,60,045,42,12,15,300,30*7A",
-                                       "$GPGSV,2,2,06,24,50,090,38,25,10,010,*4B",
+                                       "$GPGSV,2,1,08,04,45,120,40,05,30,200,35,09,60,045,42,12,15,300,30*7D",
+                                       "$GPGSV,2,2,08,24,50,090,38,25,10,010,,28,20,100,33,30,05,350,25*79",
                                        "$GPRMC,123519,A,2501.8000,N,12133.8700,E,010.0,030.0,151226,003.1,W*69", ""})
         Dim here As String = Path.GetDirectoryName(GetType(Program).Assembly.Location)
         Using receiver As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("bash", """" & Path.Combine(here, "gps-receiver.sh") & """ """ & sentences & """") With {.UseShellExecute = False})
@@ -179,6 +180,10 @@ Public Class GpsTests
                        Assert.Equal("Have location", Main.GPSst.Text)
                        gps.btnGpsPointSave.PerformClick()
                        gps.btnGpsPointSave.PerformClick()
+                       ' A point saved after its layer was taken off the map puts the layer back.
+                       Main.Legend1.SelectedLayer = Enumerable.Range(0, 100).First(Function(h) Main.mapMain.LayerName(h) = "GPSPoints")
+                       Main.removeLayer.PerformClick()
+                       gps.btnGpsPointSave.PerformClick()
                    End Sub)
         Finally
             Environment.SetEnvironmentVariable("GARNEVIO_LOCATION_FILE", Nothing)
@@ -188,8 +193,8 @@ Public Class GpsTests
         Near(2769330.347, here(1))
         Dim sf As New Shapefile
         Assert.True(sf.Open(Program.DataDir & "/GPSTrack/GPSPoints.shp"))
-        Assert.Equal(2, sf.NumShapes)
-        Assert.Equal({"GPS0", "GPS1"}, {sf.CellValue(0, 0), sf.CellValue(0, 1)})
+        Assert.Equal(3, sf.NumShapes)
+        Assert.Equal({"GPS0", "GPS1", "GPS2"}, {sf.CellValue(0, 0), sf.CellValue(0, 1), sf.CellValue(0, 2)})
         Assert.Equal(here(0), sf.Shape(1).Point(0).x, 2)
         Assert.True(LayerNamed("GPSPoints") >= 0)
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
@@ -256,7 +261,11 @@ Public Class GpsTests
 
     <Fact>
     Public Sub NavigatingToALandNumberOfADistrictWithItsRoadMap()
-        Dim dir As String = District()
+        ' A data folder whose name is longer than the usual one.
+        Ui.Run(Sub() Main.DataDir = Folder)
+        Directory.CreateDirectory(Folder & "/GPSTrack")
+        Dim dir As String = Folder & "/LandMap/" & m_City & "/大安區/"
+        Directory.CreateDirectory(dir)
         TestData.LandMap(dir & "A0001-學府段.shp")
         Directory.CreateDirectory(dir & "OtherMap")
         TestData.Polygons(dir & "OtherMap/大安區路網圖.shp", 250000, 2700200)
@@ -271,7 +280,7 @@ Public Class GpsTests
                    gps.cbLandID.SelectedItem = "2"
                    gps.chkInsertRoadmap.Checked = True
                End Sub)
-        Assert.Equal({m_City, "大安區"}, File.ReadAllLines(Program.DataDir & "/GPSTrack/AutoPlugIn.last"))
+        Assert.Equal({m_City, "大安區"}, File.ReadAllLines(Folder & "/GPSTrack/AutoPlugIn.last"))
         Dim section As Integer = LayerNamed("A0001-學府段")
         Assert.Equal(2, Ui.Run(Function() Main.Legend1.Layers.GroupOf(section)))
         Replay(gps, {24.4065, 121.0005})
@@ -283,25 +292,46 @@ Public Class GpsTests
 
     <Fact>
     Public Sub NavigatingToAValueOfAFieldOfAReferenceLayer()
-        Ui.WhenFileDialog(TestData.Points(Path.Combine(Folder, "wells.shp"), {250100, 2700100}, {250300, 2700300}))
+        ' A layer of two fields and no shapes, and lots whose handle is not their place on the map
+        ' once the layer of roads below them is removed.
+        Dim empty As New Shapefile
+        empty.CreateNew(Path.Combine(Folder, "empty.shp"), ShpfileType.SHP_POLYGON)
+        empty.EditInsertField(New Field With {.Name = "甲", .Type = FieldType.STRING_FIELD, .Width = 5}, 0)
+        empty.EditInsertField(New Field With {.Name = "乙", .Type = FieldType.STRING_FIELD, .Width = 5}, 1)
+        empty.StopEditingShapes(True, True)
+        Ui.WhenFileDialog(TestData.Polygons(Path.Combine(Folder, "roads.shp"), 250000, 2700000), empty.Filename, TestData.Polygons(Path.Combine(Folder, "lots.shp"), 250100, 2700100))
         Ui.Run(Sub() Main.IconAddSHP.PerformClick())
+        Dim roads As Integer = LayerNamed("roads")
+        Ui.Run(Sub()
+                   Main.Legend1.SelectedLayer = roads
+                   Main.removeLayer.PerformClick()
+               End Sub)
         Dim gps As GARNEVIO.frmGPS = OpenGps()
         Ui.Run(Sub()
                    Assert.True(gps.RBbyField.Enabled)
                    gps.RBbyField.Checked = True
-                   Assert.Equal({"wells"}, gps.cbSelectLayer.Items.Cast(Of String).ToArray())
-                   gps.cbSelectLayer.SelectedIndex = 0
-                   Assert.Equal({"w0", "w1"}, gps.cbSelectID.Items.Cast(Of String).ToArray())
+                   gps.cbSelectLayer.SelectedItem = "empty"
+                   gps.cbSelectField.SelectedIndex = 1
+                   Assert.Empty(gps.cbSelectID.Items)
+                   gps.cbSelectLayer.SelectedItem = "lots"
+                   Assert.Equal({"p0", "p1"}, gps.cbSelectID.Items.Cast(Of String).ToArray())
                    gps.cbSelectID.SelectedIndex = 1
                End Sub)
+        ' The map shows the lot chosen, around its centre.
+        Dim box() As Double = MapBox()
+        Assert.Equal(250170, (box(0) + box(2)) / 2, 3)
+        Assert.Equal(2700120, (box(1) + box(3)) / 2, 3)
         Replay(gps, {24.4065, 121.0005})
-        Dim d As Integer = Distance(250300, 2700300)
-        Assert.Equal("    設定導航至   w1 , 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
+        Dim d As Integer = Distance(250170, 2700120)
+        Assert.Equal("    設定導航至   p1 , 距離目標點 : " & d & " 公尺  約" & Math.Round(d / 1000, 2) & " 公里", Ui.Run(Function() Main.ltNavInfo.Text))
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
     End Sub
 
     <Fact>
     Public Sub NavigatingToAFoundPointOfTheSurveyPlan()
+        ' Another layer is on the map first, so the plan's handle is not 0.
+        Ui.WhenFileDialog(TestData.Polygons(Path.Combine(Folder, "roads.shp"), 250000, 2700000))
+        Ui.Run(Sub() Main.IconAddSHP.PerformClick())
         Dim plan As New Shapefile
         plan.CreateNew(Program.DataDir & "/GPSTrack/Layers/勘察計畫.shp", ShpfileType.SHP_POINT)
         For Each name As String In {"編號", "X坐標", "Y坐標", "勘查地號"}
@@ -319,6 +349,7 @@ Public Class GpsTests
         Ui.Run(Sub()
                    Assert.True(gps.RBbyFoundPt.Enabled)
                    gps.RBbyFoundPt.Checked = True
+                   Assert.Equal({"勘察計畫"}, gps.cbSelectLayer.Items.Cast(Of String).ToArray())
                    Assert.Equal({"F1"}, gps.cbSelectID.Items.Cast(Of String).ToArray())
                    Assert.Equal("臺北市大安區" & vbCrLf & "123地號", gps.Label12.Text)
                End Sub)
