@@ -279,7 +279,7 @@ Partial Public Class frmGPS
         ' [ADD]
         '      (1) max track point : 100
         '      (2) exit : when close the button , it will restart drawing again with clearDrawings()
-        '      (3) re-draw-track : when q=100 ,clearDrawings in reverse order : draw_hand_track-i 
+        '      (3) re-draw-track : when q=100 ,clearDrawings of the handles kept in track(i, 2)
         '---------------------------------
         '---**** current gps point([GPSx,GPSY]) MUST add to the track array first ****---
 
