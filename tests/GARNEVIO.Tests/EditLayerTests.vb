@@ -246,7 +246,16 @@ Public Class EditLayerTests
 
     <Fact>
     Public Sub LabelSettingsApplyToTheLayerAndComeBackWithIt()
-        AddLandMap()
+        ' The section's name holds a comma, which its labels keep.
+        m_File = TestData.LandMap(Path.Combine(Folder, "A0001-學府段.shp"))
+        Dim sf As New Shapefile
+        sf.Open(m_File)
+        For i As Integer = 0 To sf.NumShapes - 1
+            sf.EditCellValue(4, i, "學,府")
+        Next
+        sf.StopEditingTable(True)
+        AddLayerFile(m_File)
+        m_Layer = LayerNamed("A0001-學府段")
         Ui.WhenDialog(Of ColorDialog)(Sub(d, f)
                                           d.Color = Color.FromArgb(0, 128, 0)
                                           Ui.Field(Of Button)(d, "okButton").PerformClick()
@@ -267,8 +276,12 @@ Public Class EditLayerTests
         Assert.Equal({"8000,1", "1", "4"}, lbs.Take(3).ToArray())
         Assert.Equal({"1", "0", "128", "0"}, lbs.Skip(13).Take(4).ToArray())
         Assert.Equal({"3", "0.4"}, lbs.Skip(20).Take(2).ToArray())
-        Assert.Equal({"學府"}, LabelFile().Select(Function(l) l.Split(","c)(3)).Distinct().ToArray())
+        Assert.Equal({"學,府"}, LabelFile().Select(Function(l) l.Split({","c}, 4)(3)).Distinct().ToArray())
+        ' Saved again with the same field, the labels come from the .lbt file.
+        Ui.WhenShown(Of GARNEVIO.frmAttributeSet)(Sub(f) f.Button1.PerformClick())
+        Ui.Run(Sub() Main.LBAttributeSet.PerformClick())
         Ui.Run(Sub()
+                   Assert.Equal({"學,府"}, Main.mapMain.LayerList(m_Layer).Labels.Select(Function(l) l.Text).Distinct().ToArray())
                    Assert.True(Main.mapMain.ShapeLayerDrawFill(m_Layer))
                    Assert.Equal(Color.FromArgb(0, 128, 0).ToArgb(), CType(Main.mapMain.ShapeLayerFillColor(m_Layer), Color).ToArgb())
                    Assert.Equal(3, Main.mapMain.ShapeLayerLineWidth(m_Layer))
@@ -280,7 +293,7 @@ Public Class EditLayerTests
         Ui.Run(Sub() Main.IconAddSHP.PerformClick())
         m_Layer = LayerNamed("A0001-學府段")
         Ui.Run(Sub()
-                   Assert.Equal({"學府"}, Main.mapMain.LayerList(m_Layer).Labels.Select(Function(l) l.Text).Distinct().ToArray())
+                   Assert.Equal({"學,府"}, Main.mapMain.LayerList(m_Layer).Labels.Select(Function(l) l.Text).Distinct().ToArray())
                    Assert.True(Main.mapMain.ShapeLayerDrawFill(m_Layer))
                    Assert.Equal(0.4F, Main.mapMain.ShapeLayerFillTransparency(m_Layer), 3)
                    Assert.Equal(3, Main.mapMain.ShapeLayerLineWidth(m_Layer))
