@@ -25,6 +25,20 @@ Public Class EditLayerTests
         Return {Math.Round(onMap.xMin, 6), Math.Round(onMap.yMin, 6), CDbl(saved.CellValue(10, parcel)), CDbl(saved.CellValue(11, parcel))}
     End Function
 
+    ''' <summary>Drags the selected layer with the move tool from pixel (100, 100) to (160, 130); returns the map distance, x and y.</summary>
+    Private Function DragLayer() As Double()
+        Dim x0, y0, x1, y1 As Double
+        Ui.Run(Sub()
+                   Main.MoveShapes.PerformClick()
+                   Main.mapMain.PixelToProj(100, 100, x0, y0)
+                   Main.mapMain.PixelToProj(160, 130, x1, y1)
+                   Mouse(Main.mapMain, "OnMouseDown", MouseButtons.Left, 100, 100)
+                   Mouse(Main.mapMain, "OnMouseMove", MouseButtons.Left, 160, 130)
+                   Mouse(Main.mapMain, "OnMouseUp", MouseButtons.Left, 160, 130)
+               End Sub)
+        Return {x1 - x0, y1 - y0}
+    End Function
+
     Private Function LabelFile() As String()
         Return File.ReadAllLines(Path.ChangeExtension(m_File, ".lbt")).Where(Function(l) l <> "").ToArray()
     End Function
@@ -92,16 +106,7 @@ Public Class EditLayerTests
                End Sub)
         Assert.Equal({250000.0, 2700000.0}, SavedBox())
 
-        Dim x0, y0, x1, y1 As Double
-        Ui.Run(Sub()
-                   Main.MoveShapes.PerformClick()
-                   Main.mapMain.PixelToProj(100, 100, x0, y0)
-                   Main.mapMain.PixelToProj(160, 130, x1, y1)
-                   Mouse(Main.mapMain, "OnMouseDown", MouseButtons.Left, 100, 100)
-                   Mouse(Main.mapMain, "OnMouseMove", MouseButtons.Left, 160, 130)
-                   Mouse(Main.mapMain, "OnMouseUp", MouseButtons.Left, 160, 130)
-               End Sub)
-        Assert.Equal(Math.Round(250000 + x1 - x0, 6), SavedBox()(0))
+        Assert.Equal(Math.Round(250000 + DragLayer()(0), 6), SavedBox()(0))
         Ui.Run(Sub()
                    GARNEVIO.My.MyProject.Forms.frmMoveSHP.btCancel.PerformClick()
                    GARNEVIO.My.MyProject.Forms.frmMoveSHP.btEnd.PerformClick()
@@ -172,21 +177,13 @@ Public Class EditLayerTests
     <Fact>
     Public Sub ALayerDraggedOnTheMapMovesByTheDrag()
         AddLandMap()
-        Dim x0, y0, x1, y1 As Double
-        Ui.Run(Sub()
-                   Main.MoveShapes.PerformClick()
-                   Main.mapMain.PixelToProj(100, 100, x0, y0)
-                   Main.mapMain.PixelToProj(160, 130, x1, y1)
-                   Mouse(Main.mapMain, "OnMouseDown", MouseButtons.Left, 100, 100)
-                   Mouse(Main.mapMain, "OnMouseMove", MouseButtons.Left, 160, 130)
-                   Mouse(Main.mapMain, "OnMouseUp", MouseButtons.Left, 160, 130)
-               End Sub)
+        Dim d() As Double = DragLayer()
         Dim moved() As Double = Corner(0)
-        Assert.Equal(250000 + x1 - x0, moved(0), 6)
-        Assert.Equal(2700000 + y1 - y0, moved(1), 6)
-        Assert.Equal(250050 + x1 - x0, moved(2), 3)
+        Assert.Equal(250000 + d(0), moved(0), 6)
+        Assert.Equal(2700000 + d(1), moved(1), 6)
+        Assert.Equal(250050 + d(0), moved(2), 3)
         Ui.Run(Sub() GARNEVIO.My.MyProject.Forms.frmMoveSHP.btEnd.PerformClick())
-        Assert.Equal(Math.Round(250050 + x1 - x0, 3) & "," & Math.Round(2700050 + y1 - y0, 3) & ",0,1", LabelFile()(0))
+        Assert.Equal(Math.Round(250050 + d(0), 3) & "," & Math.Round(2700050 + d(1), 3) & ",0,1", LabelFile()(0))
     End Sub
 
     <Fact>
