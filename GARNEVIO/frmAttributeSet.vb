@@ -95,15 +95,15 @@ Public Class frmAttributeSet
             tbFontColor.BackColor = Color.FromArgb(255, fcR, fcG, fcB)  '字體顏色
             ' RGB packs red into the low byte, the order the map colour properties take, e.g.
             ' RGB(0, 128, 255) = 255*65536 + 128*256 = 16744448.
-            FontColor = Convert.ToInt32((RGB(fcR, fcG, fcB)))  '文字字體顏色       
+            FontColor = RGB(fcR, fcG, fcB)  '文字字體顏色       
             chkBoxLbShadow.CheckState = chkBoxFontShadow  '是否顯示字體陰影
             btSetLbshadowColor.BackColor = Color.FromArgb(rmShadow, gmShadow, bmShadow) '標籤陰影顏色
-            ShadowColor = Convert.ToInt32((RGB(rmShadow, gmShadow, bmShadow))) '標籤陰影顏色
+            ShadowColor = RGB(rmShadow, gmShadow, bmShadow) '標籤陰影顏色
             CheckBoxPolygonFill.CheckState = chkBoxPolyFill  'check mark 是否要塗滿多邊形
             PolygonColorFill.BackColor = Color.FromArgb(rPF, gPF, bPF) '塗滿顏色
-            PCF = Convert.ToInt32((RGB(rPF, gPF, bPF))) '塗滿顏色
+            PCF = RGB(rPF, gPF, bPF) '塗滿顏色
             PolygonOutLineColor.BackColor = Color.FromArgb(rPLC, gPLC, bPLC) '邊線顏色
-            POLC = Convert.ToInt32((RGB(rPLC, gPLC, bPLC))) '邊線顏色
+            POLC = RGB(rPLC, gPLC, bPLC) '邊線顏色
             ' Widths 1 to 9 sit at combo indexes 0 to 8, hence the minus one.
             PolygonOutLineWidthSet.SelectedIndex = LineWidth - 1 '線寬設定
             ' The file holds transparency as 0.0 to 1.0; the track bar holds ten times that, e.g.
@@ -146,7 +146,7 @@ Public Class frmAttributeSet
             Dim R As Integer = tbFontColor.BackColor.R
             Dim G As Integer = tbFontColor.BackColor.G
             Dim B As Integer = tbFontColor.BackColor.B
-            FontColor = Convert.ToInt32((RGB(R, G, B)))
+            FontColor = RGB(R, G, B)
             tbPreview.ForeColor = ColorDialog1.Color
         End If
     End Sub
@@ -158,7 +158,7 @@ Public Class frmAttributeSet
             Dim R As Integer = PolygonColorFill.BackColor.R
             Dim G As Integer = PolygonColorFill.BackColor.G
             Dim B As Integer = PolygonColorFill.BackColor.B
-            PCF = Convert.ToInt32((RGB(R, G, B)))
+            PCF = RGB(R, G, B)
         End If
     End Sub
 
@@ -168,7 +168,7 @@ Public Class frmAttributeSet
             Dim R As Integer = PolygonOutLineColor.BackColor.R
             Dim G As Integer = PolygonOutLineColor.BackColor.G
             Dim B As Integer = PolygonOutLineColor.BackColor.B
-            POLC = Convert.ToInt32((RGB(R, G, B)))
+            POLC = RGB(R, G, B)
         End If
     End Sub
 
@@ -248,7 +248,7 @@ Public Class frmAttributeSet
             ' Maximum is NumShapes - 1 so that Value = iShape reaches it on the last shape.
             frmMain.ToolStripProgressBar1.Maximum = sf.NumShapes - 1
 
-            frmMain.mapMain.UseLabelCollision(LayerHandle) = 1  'True
+            frmMain.mapMain.UseLabelCollision(LayerHandle) = True
             frmMain.mapMain.LayerLabelsScale(LayerHandle) = False
             '設定標籤顯示屬性
             frmMain.mapMain.LayerFont(LayerHandle, FontStyle, FontSize)
@@ -431,7 +431,7 @@ Public Class frmAttributeSet
             '點符號顏色
             frmMain.mapMain.ShapeLayerPointColor(LayerHandle) = spFilled
             frmMain.mapMain.ShapeLayerPointSize(LayerHandle) = PointsiZ
-            frmMain.mapMain.ShapeLayerPointType(LayerHandle) = 1
+            frmMain.mapMain.ShapeLayerPointType(LayerHandle) = MapWinGIS.tkPointType.ptCircle
         End If
         '讀寫LBS檔案
         lbsfName = shapeDirectory & "\" & shapeFilename & ".lbs"
@@ -488,7 +488,7 @@ Public Class frmAttributeSet
             Dim R As Integer = btSetLbshadowColor.BackColor.R
             Dim G As Integer = btSetLbshadowColor.BackColor.G
             Dim B As Integer = btSetLbshadowColor.BackColor.B
-            ShadowColor = Convert.ToInt32((RGB(R, G, B))) '標籤陰影顏色
+            ShadowColor = RGB(R, G, B) '標籤陰影顏色
         End If
     End Sub
 

@@ -14,7 +14,6 @@ Public Class frmCreateForestryLayer
         End If
         Try
             If tbForestryName.Text <> "" Then
-                Dim reponse As String = ""
                 ' The new name is checked once, against the layer of that name in the folder.
                 For Each SHPfileName As System.IO.FileInfo In {New System.IO.FileInfo(frmMain.DataDir & "\Forestry\" & tbForestryName.Text & ".shp")}
                     If Not SHPfileName.Exists Then

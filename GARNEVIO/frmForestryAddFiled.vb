@@ -51,8 +51,7 @@ Public Class frmForestryAddFiled
             End If
         Next
 
-        Dim fld As MapWinGIS.Field = New MapWinGIS.Field()
-        fld = New MapWinGIS.Field() 'first set the type, then add the info from the GUI
+        Dim fld As MapWinGIS.Field = New MapWinGIS.Field() 'first set the type, then add the info from the GUI
         fld.Name = fldName
         Select Case fldType
             Case "雙精度實數(Double)"
@@ -74,8 +73,7 @@ Public Class frmForestryAddFiled
 
         'Add the field to the shapefile's attribute table
         sf.StartEditingTable()
-        Dim fieldIndex As Integer = numFields
-        sf.EditInsertField(fld, fieldIndex)
+        sf.EditInsertField(fld, numFields)
         sf.StopEditingTable(True)
         Return numFields
     End Function

@@ -135,12 +135,12 @@ Public Class frmIdentifierByLandNum
                 Dim inRow As DataRow = tb.NewRow()  '建立空白列
                 Dim infield As MapWinGIS.Field
                 infield = sf.Field(i)
-                inRow("欄位名稱") = CType(sf.Field(i), MapWinGIS.Field).Name.ToString  '設定欄位名稱
-                Dim FieldName As String = CType(infield, MapWinGIS.Field).Name.ToString
-                If CType(infield, MapWinGIS.Field).Type = 2 Then
+                inRow("欄位名稱") = infield.Name  '設定欄位名稱
+                Dim FieldName As String = infield.Name
+                If infield.Type = MapWinGIS.FieldType.DOUBLE_FIELD Then
                     ' Integer and double fields show 0 when the cell is empty.
                     inRow("資料") = IIf(sf.CellValue(i, shp) = Nothing, 0, sf.CellValue(i, shp)) '設定欄位值
-                ElseIf CType(infield, MapWinGIS.Field).Type = 1 Then
+                ElseIf infield.Type = MapWinGIS.FieldType.INTEGER_FIELD Then
                     inRow("資料") = IIf(sf.CellValue(i, shp) = Nothing, 0, sf.CellValue(i, shp)) '設定欄位值
                 Else
                     ' The parcel number is stored encrypted and is decrypted only for display.

@@ -137,7 +137,7 @@ Partial Class frmMain
         Me.Label1 = New System.Windows.Forms.Label
         Me.TabPage4 = New System.Windows.Forms.TabPage
         Me.TabPage5 = New System.Windows.Forms.TabPage
-        Me.TextBox1 = New System.Windows.Forms.TextBox
+        Me.txtNMEA = New System.Windows.Forms.TextBox
         Me.mapMain = New AxMapWinGIS.AxMap
         Me.ContextMenu1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.GroupsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
@@ -1089,7 +1089,7 @@ Partial Class frmMain
         '
         'TabPage5
         '
-        Me.TabPage5.Controls.Add(Me.TextBox1)
+        Me.TabPage5.Controls.Add(Me.txtNMEA)
         Me.TabPage5.Location = New System.Drawing.Point(4, 21)
         Me.TabPage5.Name = "TabPage5"
         Me.TabPage5.Size = New System.Drawing.Size(233, 289)
@@ -1097,14 +1097,14 @@ Partial Class frmMain
         Me.TabPage5.Text = "NMEA"
         Me.TabPage5.UseVisualStyleBackColor = True
         '
-        'TextBox1
+        'txtNMEA
         '
-        Me.TextBox1.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.TextBox1.Location = New System.Drawing.Point(0, 0)
-        Me.TextBox1.Multiline = True
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(233, 289)
-        Me.TextBox1.TabIndex = 0
+        Me.txtNMEA.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.txtNMEA.Location = New System.Drawing.Point(0, 0)
+        Me.txtNMEA.Multiline = True
+        Me.txtNMEA.Name = "txtNMEA"
+        Me.txtNMEA.Size = New System.Drawing.Size(233, 289)
+        Me.txtNMEA.TabIndex = 0
         '
         'mapMain
         '
@@ -1627,7 +1627,7 @@ Partial Class frmMain
     Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
     Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtNMEA As System.Windows.Forms.TextBox
     Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator

@@ -60,27 +60,27 @@ Partial Public Class frmMain
             COLOR_G = LineInput(3)
             COLOR_B = LineInput(3)
             ' RGB packs R + G*256 + B*65536, so (255, 128, 0) gives 33023.
-            FONT_COLOR = Convert.ToInt32(RGB(COlOR_R, COLOR_G, COLOR_B))
+            FONT_COLOR = RGB(COlOR_R, COLOR_G, COLOR_B)
 
             'Shadow Property
             DRAW_SHADOW = LineInput(3)
             SHADOW_R = LineInput(3)
             SHADOW_G = LineInput(3)
             SHADOW_B = LineInput(3)
-            SHADOW_COLOR = Convert.ToInt32(RGB(SHADOW_R, SHADOW_G, SHADOW_B))
+            SHADOW_COLOR = RGB(SHADOW_R, SHADOW_G, SHADOW_B)
 
             'Fill Property
             DRAW_FILL = LineInput(3)
             FILL_R = LineInput(3)
             FILL_G = LineInput(3)
             FILL_B = LineInput(3)
-            FILL_COLOR = Convert.ToInt32(RGB(FILL_R, FILL_G, FILL_B))
+            FILL_COLOR = RGB(FILL_R, FILL_G, FILL_B)
 
             ' Line Property
             LINE_R = LineInput(3)
             LINE_G = LineInput(3)
             LINE_B = LineInput(3)
-            LINE_COLOR = Convert.ToInt32(RGB(LINE_R, LINE_G, LINE_B))
+            LINE_COLOR = RGB(LINE_R, LINE_G, LINE_B)
 
             LINE_WIDTH = Val(LineInput(3))
             TRANSPARENCY = LineInput(3)
@@ -122,7 +122,7 @@ Partial Public Class frmMain
                 mapMain.set_ShapeLayerDrawFill(LayerHandle, True)
                 mapMain.set_ShapeLayerFillColor(LayerHandle, FILL_COLOR)
                 ' Transparency is used only when fill is drawn.
-                mapMain.set_ShapeLayerFillTransparency(LayerHandle, CType(CDbl(TRANSPARENCY), Single))
+                mapMain.set_ShapeLayerFillTransparency(LayerHandle, CSng(TRANSPARENCY))
             Else
                 mapMain.set_ShapeLayerDrawFill(LayerHandle, False)
             End If

@@ -318,8 +318,6 @@ Partial Public Class frmMain
     End Sub
     Private Sub AddAirPhoto(ByVal filename As String, ByVal LV As Integer)
         If System.IO.File.Exists(filename) Then
-            Dim lindex As Integer
-            Dim objGrid As New MapWinGIS.Grid
             Dim tmpName As String
             Dim ImgExtLen As Integer
             Dim camp As New MapWinGIS.Image

@@ -142,9 +142,7 @@ Partial Public Class frmMain
         Dim dialog As New OpenFileDialog() : dialog.Multiselect = True
         dialog.Filter = "Shape Files (*.shp)|*.shp"
         If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Dim fileType As String = Path.GetExtension(dialog.FileName).ToLower()
             Dim name As String = "" : Dim TFNum As Integer = dialog.SafeFileNames.Length : Dim Shno As Integer = 0
-            Dim LayersNum As Integer = 0 : LayersNum = Legend1.Layers.Count
             ToolStripProgressBar1.Visible = True
             ' The maximum equals the file count, so the bar fills exactly after the last file.
             ' DoEvents lets it repaint between files.
@@ -162,13 +160,10 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub AddAirPhotos()
-        Dim GridPic = New MapWinGIS.Grid
-        Dim ImgPic = New MapWinGIS.Image
         Dim dg = New OpenFileDialog()
         dg.Multiselect = True : Dim name As String = ""
         dg.Filter = "所有影像格式(ecw、jp2、sid、tif) |*.ecw;*.jp2;*.sid;*.tif|ECW Images (*.ecw)|*.ecw|JPEG2000 Images (*.jp2)|*.jp2|SID(MrSID Images) (*.sid)|*.sid|Geo Tiff (*.tif)|*.tif"
         If dg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Dim fileType As String = Path.GetExtension(dg.FileName).ToLower()
             Dim FNum As Integer = dg.SafeFileNames.Length
             ToolStripProgressBar1.Visible = True
             ToolStripProgressBar1.Minimum = 0 : ToolStripProgressBar1.Maximum = FNum : Dim FIdex As Integer = 0
@@ -189,19 +184,19 @@ Partial Public Class frmMain
 
 #Region "放大、拉幕============================================================================="
     Private Sub ZoomInToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomInToolStripMenuItem.Click
-        mapMain.MapCursor = 0 : mapMain.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn
+        mapMain.MapCursor = MapWinGIS.tkCursor.crsrMapDefault : mapMain.CursorMode = MapWinGIS.tkCursorMode.cmZoomIn
     End Sub
 #End Region
 
 #Region "縮小窗口  ========================================================================="
     Private Sub ZoomOutToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ZoomOutToolStripMenuItem.Click
-        mapMain.MapCursor = 0 : mapMain.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut
+        mapMain.MapCursor = MapWinGIS.tkCursor.crsrMapDefault : mapMain.CursorMode = MapWinGIS.tkCursorMode.cmZoomOut
     End Sub
 #End Region
 
 #Region "移動地圖   ========================================================================="
     Private Sub PanToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PanToolStripMenuItem.Click
-        mapMain.MapCursor = 0 : mapMain.CursorMode = MapWinGIS.tkCursorMode.cmPan
+        mapMain.MapCursor = MapWinGIS.tkCursor.crsrMapDefault : mapMain.CursorMode = MapWinGIS.tkCursorMode.cmPan
     End Sub
 #End Region
 

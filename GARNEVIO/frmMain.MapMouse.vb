@@ -147,18 +147,11 @@ Partial Public Class frmMain
 
         '***Add 按下滑鼠事件時,能夠識別點位置的功能
         If chkPointIdentifier = True Then
-            Dim WSG84_x, WSG84_y As Double '**原點上WSG84座標為0
+            Dim TWD97_x, TWD97_y As Double '**點選處的TWD97座標
             Dim TWD67_x, TWD67_y As Double 'TWD 67 twg97_to_twg67
 
-            '將輸出WSG84的數字存入變數
-            Dim x, y As Double
-            x = 0
-            y = 0
-            WSG84_x = x
-            WSG84_y = y
-
             '將螢幕滑鼠移動路徑轉換為地圖座標系
-            Call mapMain.PixelToProj(e.x, e.y, WSG84_x, WSG84_y)
+            Call mapMain.PixelToProj(e.x, e.y, TWD97_x, TWD97_y)
 
             '座標轉換公式 @ twg97_to_twg67
             Dim a, b As Double
@@ -168,24 +161,24 @@ Partial Public Class frmMain
             ' Linear shift with small cross terms. For example, (250000, 2700000) gives x = 250000
             ' - 807.8 - 3.8725 - 17.6067 = 249170.7208 and y = 2700000 + 248.6 - 41.823 - 1.63025
             ' = 2700205.14675.
-            TWD67_x = WSG84_x - 807.8 - a * WSG84_x - b * WSG84_y '**TWD67_x設定
-            TWD67_y = WSG84_y + 248.6 - a * WSG84_y - b * WSG84_x ' **TWD67_y設定
+            TWD67_x = TWD97_x - 807.8 - a * TWD97_x - b * TWD97_y '**TWD67_x設定
+            TWD67_y = TWD97_y + 248.6 - a * TWD97_y - b * TWD97_x ' **TWD67_y設定
 
             '**顯示資訊
             Dim sTxt As String
             sTxt = ""
 
-            sTxt = "TWD97(" & Math.Round(WSG84_x, 3) & "," & Math.Round(WSG84_y, 3) & ")" & vbNewLine & "TWD67(" & Math.Round(TWD67_x, 3) & "," & Math.Round(TWD67_y, 3) & ")"
+            sTxt = "TWD97(" & Math.Round(TWD97_x, 3) & "," & Math.Round(TWD97_y, 3) & ")" & vbNewLine & "TWD67(" & Math.Round(TWD67_x, 3) & "," & Math.Round(TWD67_y, 3) & ")"
 
             '**去除ToolTip，改成在mapMain圖上標註
             IdentifierPoint = mapMain.NewDrawing(1)
-            Call mapMain.DrawPoint(WSG84_x, WSG84_y, 5, RGB(255, 255, 0))
+            Call mapMain.DrawPoint(TWD97_x, TWD97_y, 5, RGB(255, 255, 0))
 
             Call mapMain.DrawingFont(IdentifierPoint, "細明體", 12)
-            Call mapMain.AddDrawingLabel(IdentifierPoint, sTxt, RGB(255, 0, 0), WSG84_x, WSG84_y, tkHJustification.hjNone)
+            Call mapMain.AddDrawingLabel(IdentifierPoint, sTxt, RGB(255, 0, 0), TWD97_x, TWD97_y, tkHJustification.hjNone)
 
             '結束套圖功能
-            mapMain.MapCursor = 0
+            mapMain.MapCursor = tkCursor.crsrMapDefault
             mapMain.CursorMode = tkCursorMode.cmNone
             chkPointIdentifier = False
         End If
@@ -260,8 +253,6 @@ Partial Public Class frmMain
             Pnum = Pnum + 1
 
             Dim i As Integer
-            Dim width_x As Double 'x軸呎吋
-            Dim width_y As Double 'y軸呎吋
 
             draw_hndl = mapMain.NewDrawing(1)
             For i = 0 To Pnum - 1

@@ -30,7 +30,7 @@ Partial Public Class frmGPS
                 If SerialPort1.IsOpen = True Then
                     data = SerialPort1.ReadExisting()
                     ' NUL characters are stripped before the raw buffer is shown.
-                    frmMain.TextBox1.Text = data.Replace(Chr(0), "")
+                    frmMain.txtNMEA.Text = data.Replace(Chr(0), "")
                     Dim GPS() As String
                     GPS = data.Split("$")
                     Dim GGA As String

@@ -123,7 +123,7 @@ Partial Public Class frmGPS
             frmMain.TWD97.Text = ""
             frmMain.TWD67.Text = ""
             frmMain.elevation.Text = ""
-            frmMain.TextBox1.Text = ""
+            frmMain.txtNMEA.Text = ""
             frmMain.lbSPH.Text = ""
             frmMain.lbNorth.Text = ""
             frmMain.IconStartGPS.Checked = False

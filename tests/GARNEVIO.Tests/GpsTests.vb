@@ -123,7 +123,7 @@ Public Class GpsTests
                    ' The arrow takes the course at the next fix.
                    Ui.WaitFor(Function() ArrowPointsTo(30), 10)
                    Assert.True(ArrowPointsTo(30))
-                   Assert.Contains("$GPRMC,123519,A,2501.8000,N", Main.TextBox1.Text)
+                   Assert.Contains("$GPRMC,123519,A,2501.8000,N", Main.txtNMEA.Text)
                    ' Eight satellites come in two full messages of four.
                    Assert.Equal({4S, 5S, 9S, 12S, 24S, 25S, 28S, 30S}, DirectCast(gps.GetType().GetField("_oldSatsID", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(gps), Short()).Take(8).ToArray())
                    Assert.True(gps.btnGpsPointSave.Enabled)
@@ -136,7 +136,7 @@ Public Class GpsTests
         Near(2769219.161, (box(1) + box(3)) / 2)
         Ui.Run(Sub() gps.btGPSclose.PerformClick())
         Ui.Run(Sub()
-                   Assert.Equal({"尚未啟動GPS!", "", "", "", ""}, {Main.GPSst.Text, Main.Lat.Text, Main.TWD97.Text, Main.TextBox1.Text, Main.lbSPH.Text})
+                   Assert.Equal({"尚未啟動GPS!", "", "", "", ""}, {Main.GPSst.Text, Main.Lat.Text, Main.TWD97.Text, Main.txtNMEA.Text, Main.lbSPH.Text})
                    Assert.False(gps.SerialPort1.IsOpen)
                End Sub)
     End Sub
