@@ -23,7 +23,7 @@ Public Class ExportTests
     Public Sub ALandMapBecomesKmlWithAPlacemarkPerParcelNamedByItsNumber()
         Dim landMap As String = TestData.LandMap(Path.Combine(Folder, "a0001.shp"))
         Dim out As String = Path.Combine(Folder, "a0001.kml")
-        Ui.Run(Sub() GARNEVIO.Module2.ConvertShapeFileToKML(landMap, out, "ff0000ff"))
+        Ui.Run(Sub() GARNEVIO.LandMapKmlExporter.ConvertShapeFileToKML(landMap, out, "ff0000ff"))
         Dim marks() As XElement = Placemarks(out)
         Assert.Equal({"1", "2", "3"}, marks.Select(Function(m) m.Element(Kml + "name").Value).ToArray())
         Assert.Contains("地號 : 2", marks(1).Element(Kml + "description").Value)
@@ -37,7 +37,7 @@ Public Class ExportTests
 
         ' A layer of two parcels or fewer gets no placemark.
         TestData.LandMap(Path.Combine(Folder, "small.shp"), 2)
-        Ui.Run(Sub() GARNEVIO.Module2.ConvertShapeFileToKML(Path.Combine(Folder, "small.shp"), out, "ff0000ff"))
+        Ui.Run(Sub() GARNEVIO.LandMapKmlExporter.ConvertShapeFileToKML(Path.Combine(Folder, "small.shp"), out, "ff0000ff"))
         Assert.Empty(Placemarks(out))
     End Sub
 
@@ -49,7 +49,7 @@ Public Class ExportTests
         Dim out As String = Path.Combine(Folder, "picked.kml")
         Try
             File.WriteAllLines(list, {"2", "0"})
-            Ui.Run(Sub() GARNEVIO.Module3.ConvertShpsToKML(landMap, out))
+            Ui.Run(Sub() GARNEVIO.KmlAndStreetViewExporter.ConvertShpsToKML(landMap, out))
         Finally
             File.Delete(list)
         End Try
@@ -64,7 +64,7 @@ Public Class ExportTests
     Public Sub TheStreetViewPageShowsThePositionWithTheLandInformationEscaped()
         Dim page As String = Path.Combine(Folder, "street.html")
         Dim info As String = "縣市 : 臺北市\n鄉鎮市區 : 大安區\n事務所 : 大安\n段代碼 : 0001\n地段 : <學府>\n地號 : 1'2"
-        Ui.Run(Sub() GARNEVIO.Module3.showGoogleMapStreetView("25.0339,121.5645", info, page))
+        Ui.Run(Sub() GARNEVIO.KmlAndStreetViewExporter.showGoogleMapStreetView("25.0339,121.5645", info, page))
         Dim html As String = File.ReadAllText(page)
         ' What a browser shows: the script's \uXXXX escapes undone, then the HTML entities.
         Dim shown As Func(Of String, String) = Function(pattern) Net.WebUtility.HtmlDecode(Text.RegularExpressions.Regex.Unescape(Text.RegularExpressions.Regex.Match(html, pattern).Groups(1).Value))
@@ -83,9 +83,9 @@ Public Class ExportTests
         Directory.CreateDirectory(Path.GetDirectoryName(reference))
         Try
             File.WriteAllLines(reference, {"Y,臺北市,YA,大安,學府,大安區,0012,學府,,0,,,", "", "Y,臺北市,YA,大安,龍泉,大安區,0013,龍泉,,0,,,"})
-            Assert.Equal("Y,龍泉,0013", Ui.Run(Function() GARNEVIO.Module2.get_Land_code("YA0013")))
-            Assert.Equal("Y,,0099", Ui.Run(Function() GARNEVIO.Module2.get_Land_code("YA0099")))
-            Assert.Equal(",,", Ui.Run(Function() GARNEVIO.Module2.get_Land_code("")))
+            Assert.Equal("Y,龍泉,0013", Ui.Run(Function() GARNEVIO.LandMapKmlExporter.get_Land_code("YA0013")))
+            Assert.Equal("Y,,0099", Ui.Run(Function() GARNEVIO.LandMapKmlExporter.get_Land_code("YA0099")))
+            Assert.Equal(",,", Ui.Run(Function() GARNEVIO.LandMapKmlExporter.get_Land_code("")))
         Finally
             File.Delete(reference)
         End Try

@@ -4,7 +4,7 @@ Imports System.Text
 Imports System.IO
 Imports MapWinGeoProc
 
-Module Module3
+Module KmlAndStreetViewExporter
     '  ----------------------        ShapeFile 轉 KML           '選點
     ' 整體程式
     Public Sub ConvertShpsToKML(ShapeFileName As String, KMLFileName As String)

@@ -1,6 +1,6 @@
 Imports MapWinGIS
 
-Module Module2
+Module LandMapKmlExporter
     Dim kmlcolor As String = ""
     ''' <summary>
     ''' Shapefile columns 0 to 11 are read by position: 0 to 5 are region and section fields, 6
