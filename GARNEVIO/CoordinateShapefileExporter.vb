@@ -85,7 +85,6 @@ Module CoordinateShapefileExporter
             ' colorfill is absent.
             If hasColorfill = False Then
                 Dim currfld As New MapWinGIS.Field
-                currfld = New MapWinGIS.Field
                 currfld.Name = "colorfill"
                 currfld.Type = MapWinGIS.FieldType.STRING_FIELD
                 currfld.Precision = 0
@@ -93,7 +92,6 @@ Module CoordinateShapefileExporter
                 colorfill = l
                 cflag = modefy_sf.EditInsertField(currfld, l)
                 Dim currfld2 As New MapWinGIS.Field
-                currfld2 = New MapWinGIS.Field
                 currfld2.Name = "linecolor"
                 currfld2.Type = MapWinGIS.FieldType.STRING_FIELD
                 currfld2.Precision = 0
@@ -101,7 +99,6 @@ Module CoordinateShapefileExporter
                 linecolor = l + 1
                 cflag = modefy_sf.EditInsertField(currfld2, l + 1)
                 Dim currfld3 As New MapWinGIS.Field
-                currfld3 = New MapWinGIS.Field
                 currfld3.Name = "labeltxt"
                 currfld3.Type = MapWinGIS.FieldType.STRING_FIELD
                 currfld3.Precision = 0
@@ -122,9 +119,6 @@ Module CoordinateShapefileExporter
                 shp = modefy_sf.Shape(h)
                 ' Each vertex is overwritten in place, with x becoming longitude and y latitude.
                 For g As Integer = 0 To shp.numPoints - 1
-                    Dim x As Double = shp.Point(g).x
-                    Dim y As Double = shp.Point(g).y
-                    Dim temp() As String = Cal_TWD97_To_lonlat(Val(shp.Point(g).x), Val(shp.Point(g).y)).ToString.Split(",")
                     Dim A() As String = Cal_TWD97_To_lonlat(Val(shp.Point(g).x), Val(shp.Point(g).y)).ToString.Split(",")
                     Dim tcx As String = Val(A(0).ToString)
                     Dim tcy As String = Val(A(1).ToString)

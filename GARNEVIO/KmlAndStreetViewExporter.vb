@@ -54,7 +54,7 @@ Module KmlAndStreetViewExporter
             ' conversion as the vertices.
             Dim center_x As String = sf.CellValue(10, ShapeCount).ToString
             Dim center_y As String = sf.CellValue(11, ShapeCount).ToString
-            Dim lonlat() = Cal_TWD97_To_lonlat(CDbl(Val(center_x)), CDbl(Val(center_y))).ToString.Split(",")
+            Dim lonlat() = Cal_TWD97_To_lonlat(Val(center_x), Val(center_y)).Split(",")
 
             ' 檢查Shape的型態
             Select Case sf.Shape(ShapeCount).ShapeType
@@ -181,19 +181,17 @@ Module KmlAndStreetViewExporter
         For i As Integer = 0 To Shape.numPoints - 1
             ' Every vertex is projected on its own. The split result must have two parts, because
             ' index 0 is longitude and index 1 is latitude.
-            Dim lonlat() = Cal_TWD97_To_lonlat(CDbl(Val(Shape.Point(i).x)), CDbl(Val(Shape.Point(i).y))).ToString.Split(",")
-            Dim t As String = lonlat(0).ToString & "-" & lonlat(1).ToString
+            Dim lonlat() = Cal_TWD97_To_lonlat(Val(Shape.Point(i).x), Val(Shape.Point(i).y)).Split(",")
 
             Dim elevation As Double = 0
-            ' The names are swapped: y holds longitude and x holds latitude. This matches the
-            ' lon,lat,alt order that KML coordinates require.
-            Dim y As Double = CDbl(Val(lonlat(0).ToString))
-            Dim x As Double = CDbl(Val(lonlat(1).ToString))
+            ' KML coordinates are written in lon,lat,alt order.
+            Dim lon As Double = Val(lonlat(0))
+            Dim lat As Double = Val(lonlat(1))
 
 
             oWrite.Write("                  ")
-            oWrite.Write(FormatNumber(y, 8) & ",")
-            oWrite.Write(FormatNumber(x, 8) & ",")
+            oWrite.Write(FormatNumber(lon, 8) & ",")
+            oWrite.Write(FormatNumber(lat, 8) & ",")
             oWrite.Write(FormatNumber(elevation, 1) & " ")
             oWrite.WriteLine()
 

@@ -183,7 +183,6 @@ Module LandMapKmlExporter
 
         For i = 0 To Shape.numPoints - 1
             Dim Point_LonLat() As String = Cal_TWD97_To_lonlat(Val(Shape.Point(i).x), Val(Shape.Point(i).y)).ToString.Split(",")
-            Dim xy_value As String = Point_LonLat(0).ToString + "-" + Point_LonLat(1).ToString
 
             x = Val(Point_LonLat(0).ToString)
             y = Val(Point_LonLat(1).ToString)

@@ -62,7 +62,6 @@ Partial Public Class frmGPS
 
     Private Sub CreateGPSPoint(GPSfile As String, Ptx As Double, Pty As Double)
         Dim shapefile As New MapWinGIS.Shapefile
-        Dim LayerField As New MapWinGIS.Field
         Dim chkedit As Boolean
         Dim shapefilePath As String = GPSfile
         Try

@@ -245,10 +245,10 @@ Partial Public Class frmGPS
         ' Reads 14 slots, so each _oldSats array needs at least 14 elements.
         For i = 0 To 13
 
-            Dim satid As String = CInt(_oldSatsID(i))
-            Dim elevation As String = CInt(_oldSatsElev(i))
-            Dim azimuth As String = CInt(_oldSatsAzi(i))
-            Dim snr As String = CInt(_oldSatsSNR(i))
+            Dim satid As String = _oldSatsID(i)
+            Dim elevation As String = _oldSatsElev(i)
+            Dim azimuth As String = _oldSatsAzi(i)
+            Dim snr As String = _oldSatsSNR(i)
 
             ' A slot is drawn only when elevation, azimuth and SNR are all nonzero, which also
             ' hides a satellite at exactly 0° azimuth or elevation.
@@ -303,10 +303,10 @@ Partial Public Class frmGPS
 
     Private Sub cbCountry_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbCountry.SelectedIndexChanged
         Try
-            Dim cCity As String = cbCountry.SelectedItem.ToString
+            Dim cCountry As String = cbCountry.SelectedItem.ToString
             cbSectionName.Items.Clear()
             Dim cDir As String = ""
-            Dim MapCountry() As String = Directory.GetFiles(frmMain.DataDir & "\LandMap\" & cbCity.SelectedItem.ToString & "\" & cCity & "\", "*.shp")
+            Dim MapCountry() As String = Directory.GetFiles(frmMain.DataDir & "\LandMap\" & cbCity.SelectedItem.ToString & "\" & cCountry & "\", "*.shp")
             For Each cDir In MapCountry
                 ' The file's name; the next line drops ".shp".
                 Dim KCC As String = Path.GetFileName(cDir)
@@ -399,9 +399,6 @@ Partial Public Class frmGPS
                             ' These are the lower-left corner from the file's own georeferencing.
                             MinX1 = aix.GetOriginalXllCenter() - 0.25
                             MinY1 = aix.GetOriginalYllCenter() - 0.25
-                            Dim GridTopWidth As Integer = aix.GetOriginalWidth()
-                            Dim GridTopHeight As Integer = aix.GetOriginalHeight()
-                            Dim dX1 As Double = aix.GetOriginal_dX()
                             Dim dY1 As Double = aix.GetOriginal_dY()
                             ' A negative dY means rows run downward, so MinY drops by height ×
                             ' |dY|: 1000 rows at -0.5 lower it by 500.

@@ -13,8 +13,6 @@ Partial Public Class frmGPS
 
     Friend WithEvents cbLandID As System.Windows.Forms.ComboBox
 
-    Dim Added As Boolean
-
     Private Sub cbSectionName_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbSectionName.SelectedIndexChanged
         Try
             cbLandID.Items.Clear()
@@ -46,8 +44,6 @@ Partial Public Class frmGPS
                     frmMain.showLabel(LayerNum, FileName)
                 End If
             End If
-
-            Added = True
 
             Dim LayerHandle As Integer = 0
             ' The last layer whose name equals the section name wins; if none matches, index 0 is
@@ -395,7 +391,6 @@ Partial Public Class frmGPS
     Private Sub AddAirPhoto(ByVal filename As String, ByVal LV As Integer)
         If File.Exists(filename) = True Then
             Dim Layer As Integer = LV
-            Dim ashpfile As New MapWinGIS.Grid
             Dim img As New MapWinGIS.Image
             Dim ImageLayerHandle As Integer
 

@@ -50,7 +50,7 @@ Partial Public Class frmGPS
                 Dim sLine As String = LineInput(1)
                 FileClose(1)
                 ' Val gives 0 for a line that does not start with a number.
-                BaudRate = CInt(Val(sLine.ToString))
+                BaudRate = CInt(Val(sLine))
                 ' The selection only takes effect if the line matches a list item's text exactly.
                 cbBaudRate.SelectedItem = sLine
             Catch ex As Exception
@@ -266,7 +266,6 @@ Partial Public Class frmGPS
                 Dim MyMapLayerHandle As Integer = frmMain.Legend1.Groups(1).LayerHandle(lyrIndex)
 
                 OtherShp = frmMain.mapMain.GetObject(MyMapLayerHandle)
-                Dim SHPFileName As String = OtherShp.Filename
                 ' OtherMapField is a class field, so after this loop it holds NumFields.
                 For OtherMapField = 0 To OtherShp.NumFields - 1
                     cbSelectField.Items.Add(OtherShp.Field(OtherMapField).Name)

@@ -1,5 +1,5 @@
 ' Stand-in for the MapWinGIS library's data classes (Shapefile, Shape, Point, Extents, Field,
-' Utils, Image, Grid and their enums), which this machine cannot have. Shapes and attributes are
+' Utils, Image and their enums), which this machine cannot have. Shapes and attributes are
 ' held in memory and edited there; Open, CreateNew, StopEditingShapes, StopEditingTable and Close
 ' read and write real .shp/.shx/.dbf files through NetTopologySuite.IO.Esri.Shapefile. Text in the
 ' .dbf is kept in Big5 (code page 950), the Traditional Chinese code page of the program's data.
@@ -238,10 +238,6 @@ Namespace MapWinGIS
         Public Function Area(ByVal Shape As MapWinGIS.Shape) As Double
             Return Math.Abs(Shape.SignedArea())
         End Function
-    End Class
-
-    ''' <summary>Made by the program but never used for anything; it holds no data.</summary>
-    Public Class Grid
     End Class
 
     Public Class Shapefile
