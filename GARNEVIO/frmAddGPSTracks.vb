@@ -24,8 +24,9 @@ Public Class frmAddGPSTracks
         For i = frmMain.Legend1.Layers.Count - 1 To 0 Step -1
             ' Drop the old temp layer from the map before its files are deleted and rebuilt, so
             ' only one track shows.
-            If frmMain.Legend1.Map.LayerName(frmMain.mapMain.get_LayerHandle(i)) = "gpstrack" Then      '----------移除暫存檔案----------------
-                frmMain.Legend1.Layers.Remove(frmMain.mapMain.get_LayerHandle(i))
+            Dim LayerHandle As Integer = frmMain.mapMain.get_LayerHandle(i)
+            If frmMain.Legend1.Map.LayerName(LayerHandle) = "gpstrack" Then      '----------移除暫存檔案----------------
+                frmMain.Legend1.Layers.Remove(LayerHandle)
                 frmMain.Legend1.Refresh()
             End If
         Next

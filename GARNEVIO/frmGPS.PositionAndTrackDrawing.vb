@@ -323,11 +323,8 @@ Partial Public Class frmGPS
                     For j = 0 To 98
                         If j = 0 And lastx <> 0 Then
                             frmMain.mapMain.DrawLineEx(draw_hand_track1, lastx, lasty, track(j, 0), track(j, 1), 3, RGB(255, 200, 0))
-                            frmMain.mapMain.DrawLineEx(draw_hand_track1, track(j, 0), track(j, 1), track(j + 1, 0), track(j + 1, 1), 3, RGB(255, 200, 0))
-
-                        Else
-                            frmMain.mapMain.DrawLineEx(draw_hand_track1, track(j, 0), track(j, 1), track(j + 1, 0), track(j + 1, 1), 3, RGB(255, 200, 0))
                         End If
+                        frmMain.mapMain.DrawLineEx(draw_hand_track1, track(j, 0), track(j, 1), track(j + 1, 0), track(j + 1, 1), 3, RGB(255, 200, 0))
 
                     Next
                     ' Remembers the batch's last point so the next batch can join to it.

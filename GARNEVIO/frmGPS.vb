@@ -324,22 +324,24 @@ Partial Public Class frmGPS
             For CLyrIdx2 = 0 To frmMain.Legend1.Layers.Count - 1
                 ' With an empty group 1 the search stops and OtherShp keeps the layer set earlier.
                 If frmMain.Legend1.Groups(1).LayerCount < 1 Then Exit For
-                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
+                Dim LayerHandle As Integer = frmMain.mapMain.get_LayerHandle(CLyrIdx2)
+                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(LayerHandle)
 
                 If TestLayerName = "勘察計畫" Then
-                    OtherShp = frmMain.mapMain.GetObject(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
-                    lid = frmMain.mapMain.get_LayerHandle(CLyrIdx2)
+                    OtherShp = frmMain.mapMain.GetObject(LayerHandle)
+                    lid = LayerHandle
                     Exit For
                 End If
             Next
         Else
             For CLyrIdx2 = 0 To frmMain.Legend1.Layers.Count - 1
                 If frmMain.Legend1.Groups(1).LayerCount < 1 Then Exit For
-                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
+                Dim LayerHandle As Integer = frmMain.mapMain.get_LayerHandle(CLyrIdx2)
+                Dim TestLayerName As String = frmMain.Legend1.Map.LayerName(LayerHandle)
 
                 If TestLayerName = cbSelectLayer.SelectedItem.ToString Then
-                    OtherShp = frmMain.mapMain.GetObject(frmMain.mapMain.get_LayerHandle(CLyrIdx2))
-                    lid = frmMain.mapMain.get_LayerHandle(CLyrIdx2)
+                    OtherShp = frmMain.mapMain.GetObject(LayerHandle)
+                    lid = LayerHandle
                     Exit For
                 End If
             Next
